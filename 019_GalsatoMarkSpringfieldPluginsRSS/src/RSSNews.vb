@@ -506,6 +506,7 @@ Public Class RSSNews
                     Dim strURL As String = lvwFeeds.SelectedItems(0).SubItems(3).Text
                     Dim feedid As Integer = Convert.ToInt32(lvwFeeds.SelectedItems(0).SubItems(1).Text)
                     If strURL.Length > 0 Then
+                        Internet.SetupProxy()
                         Dim dt As DataTable = GetRSSFeed(strURL, feedid)
                         If dt IsNot Nothing Then
                             Dim dr As DataRow
