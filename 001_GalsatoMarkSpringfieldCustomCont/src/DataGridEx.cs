@@ -58,6 +58,23 @@ namespace Galsato.Mark.Springfield.CustomControls
 			((System.ComponentModel.ISupportInitialize)(this)).EndInit();
 		}
 
+		/// <summary>
+		/// With ResizeLastColumn set, the last column of the first table style takes up the
+		/// width the other columns leave free.
+		/// </summary>
+		protected override void OnResize(EventArgs e)
+		{
+			base.OnResize(e);
+			if (!resizeLastColumn || TableStyles.Count == 0 || TableStyles[0].GridColumnStyles.Count == 0)
+				return;
+			GridColumnStylesCollection columns = TableStyles[0].GridColumnStyles;
+			int free = ClientSize.Width - (TableStyles[0].RowHeadersVisible ? TableStyles[0].RowHeaderWidth : 0) - SystemInformation.VerticalScrollBarWidth - 4;
+			for (int i = 0; i < columns.Count - 1; i++)
+				free -= columns[i].Width;
+			if (free > 0)
+				columns[columns.Count - 1].Width = free;
+		}
+
 		protected override void OnMouseDown(System.Windows.Forms.MouseEventArgs e)
 		{
 			try
