@@ -429,12 +429,14 @@ Public Class SongBrowserControl
             Me.grdSongs.DataSource = dv
 
             ' This relies on the grid's child controls being ordered horizontal bar at 0 and
-            ' vertical bar at 1. If that order differs, the casts fail.
+            ' vertical bar at 1. Mono's DataGrid keeps its bars out of Controls, so there is nothing to enable.
+            If Me.grdSongs.Controls.Count > 1 Then
             vsb = Me.grdSongs.Controls(1)
             hsb = Me.grdSongs.Controls(0)
 
             vsb.Enabled = True
             hsb.Enabled = True
+            End If
         End If
     End Sub
 

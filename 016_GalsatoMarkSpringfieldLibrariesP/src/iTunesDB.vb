@@ -33,7 +33,7 @@ Public Class iTunesDB
 
     ''' <summary>
     ''' iPodDriveLetter must end with a path separator, for example "E:\" gives
-    ''' "E:\Ipod_Control\iTunes\iTunesDB". If the file is absent nothing is parsed, ds stays Nothing
+    ''' "E:\iPod_Control\iTunes\iTunesDB". If the file is absent nothing is parsed, ds stays Nothing
     ''' and ValidiTunesDB stays False.
     ''' </summary>
     Public Sub New(ByVal iPodDriveLetter As String)
@@ -42,7 +42,7 @@ Public Class iTunesDB
 
         Dim iTunesPath
 
-        iTunesPath = iPodDriveLetter & "Ipod_Control\iTunes\iTunesDB"
+        iTunesPath = iPodDriveLetter & "iPod_Control\iTunes\iTunesDB"
 
         If IO.File.Exists(iTunesPath) Then
 
