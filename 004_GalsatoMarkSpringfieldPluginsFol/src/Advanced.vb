@@ -65,8 +65,9 @@ Public Class Advanced
             ' Maps back, e.g. "E:\Music\Rock" becomes "iPod\Music\Rock". A path without a
             ' backslash leaves the text unchanged.
             pos = folder.IndexOf("\")
+            If Me.iPodDrive <> "" AndAlso folder.StartsWith(Me.iPodDrive) Then pos = Me.iPodDrive.Length - 1
             If pos > -1 Then
-                txtDestination.Text = "iPod" & folder.Substring(pos)
+                txtDestination.Text = "iPod\" & folder.Substring(pos + 1)
             End If
         End If
         fbdBrowse.Dispose()

@@ -161,7 +161,7 @@ Public Class FolderFile
                     'item doesn't already exist, add it
                     newid = newid + 1
                     Dim isFile As Boolean = File.Exists(iString)
-                    Dim xCount As Integer = iString.LastIndexOf("\")
+                    Dim xCount As Integer = iString.LastIndexOf(Path.DirectorySeparatorChar)
                     Dim fDesc As String
                     ' For a path with no backslash, the whole string becomes the description.
                     ' A drive root such as "C:\" yields an empty description.
@@ -218,6 +218,17 @@ Public Class FolderFile
 
     End Sub
 
+    ''' <summary>
+    ''' A destination path with the separators the file system returns, so CleanDirectory can find it.
+    ''' </summary>
+    Private Function OnDisk(ByVal destPath As String) As String
+        destPath = destPath.Replace("\"c, IO.Path.DirectorySeparatorChar)
+        Do While destPath.Contains(IO.Path.DirectorySeparatorChar & IO.Path.DirectorySeparatorChar)
+            destPath = destPath.Replace(IO.Path.DirectorySeparatorChar & IO.Path.DirectorySeparatorChar, IO.Path.DirectorySeparatorChar)
+        Loop
+        Return destPath
+    End Function
+
     Private Function GetFilesToCopy(ByVal Path As String, ByVal Description As String, ByVal IsFile As Boolean, ByVal IncludeSubDirectories As Boolean, ByVal DestinationFolder As String) As DataTable
         ' Clone copies only the columns of the template table, so each call starts with an
         ' empty result.
@@ -238,10 +249,11 @@ Public Class FolderFile
             ' Synchronize has already rebased it to "E:\Notes", IndexOf gives 2 and the result
             ' is again "E:\Notes". The rewrite therefore holds up to being applied twice.
             Dim xInt As Integer = DestinationFolder.IndexOf("\")
+            If DestinationFolder.StartsWith(baseDir) Then xInt = baseDir.Length - 1
             DestinationFolder = baseDir & DestinationFolder.Substring(xInt + 1)
 
             If IsFile Then
-                xInt = Path.LastIndexOf("\")
+                xInt = Path.LastIndexOf(IO.Path.DirectorySeparatorChar)
                 Dim fName As String = Path.Substring(xInt + 1)
                 Dim dbDest As String
                 ' A single file under the default folder goes into a subfolder named by its
@@ -255,7 +267,7 @@ Public Class FolderFile
                 dbDest = DestinationFolder & fName
                 Dim dr As DataRow = outputDT.NewRow
                 dr("sourcepath") = Path
-                dr("destinationpath") = dbDest
+                dr("destinationpath") = OnDisk(dbDest)
                 ' The file is recopied only when the destination is missing or strictly older.
                 ' Equal timestamps count as up to date.
                 If File.Exists(dbDest) = False OrElse File.GetLastWriteTime(dbDest) < File.GetLastWriteTime(Path) Then
@@ -304,7 +316,7 @@ Public Class FolderFile
                 If Not ProgressCancelled Then
                     Dim baseName As String
                     Dim fName, dbDest, dbSource As String
-                    Dim xInt As Integer = fileName.LastIndexOf("\")
+                    Dim xInt As Integer = fileName.LastIndexOf(IO.Path.DirectorySeparatorChar)
                     fName = fileName.Substring(xInt + 1)
 
                     baseName = "\"
@@ -329,7 +341,7 @@ Public Class FolderFile
                     dbSource = dbDest & fName
                     Dim dr As DataRow = outputDT.NewRow
                     dr("sourcepath") = fileName
-                    dr("destinationpath") = dbSource
+                    dr("destinationpath") = OnDisk(dbSource)
                     ' This uses the same up-to-date rule as GetFilesToCopy, applied once per
                     ' file.
                     If File.Exists(dbSource) = False OrElse File.GetLastWriteTime(dbSource) < File.GetLastWriteTime(fileName) Then
@@ -508,6 +520,16 @@ Public Class FolderFile
             End If
         End If
 
+    End Sub
+#End Region
+
+#Region " Add Folder Button "
+    Public Overrides Sub CustomButton1Clicked()
+        ' The custom button "Add Folder" goes straight to the folder branch of the Add button.
+        fbdAdd.Description = textRes.GetString("MSG_SELECT_FOLDERS")
+        If fbdAdd.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            AddItems(New String() {fbdAdd.SelectedPath})
+        End If
     End Sub
 #End Region
 
@@ -708,9 +730,10 @@ Public Class FolderFile
                         sPath = dr1("sourcepath").ToString
                         'The destinationpath is in the form of X:\path\to\file and
                         'we'll change the X:\ to the iPodDrive
-                        xInt = destPath.IndexOf("\")
+                        xInt = destPath.IndexOf(IO.Path.DirectorySeparatorChar)
+                        If destPath.StartsWith(iPodDrive) Then xInt = iPodDrive.Length - 1
                         destPath = iPodDrive & destPath.Substring(xInt + 1)
-                        xInt = destPath.LastIndexOf("\")
+                        xInt = destPath.LastIndexOf(IO.Path.DirectorySeparatorChar)
                         ' The text before the last backslash is the folder that has to exist
                         ' before the copy.
                         destDir = destPath.Substring(0, xInt)

@@ -548,10 +548,10 @@ Public Class Parameters
             ' "#,##0" rounds to whole KB with group separators. 5120.4 prints as "5,120".
             sw.WriteLine("                    <td class=subtitle align=left>" & totalSize.ToString("#,##0") & " KB</td>")
             sw.WriteLine("                </tr>")
-            sw.WriteLine("            </table")
+            sw.WriteLine("            </table>")
             sw.WriteLine("        </td>")
             sw.WriteLine("    </tr>")
-            sw.WriteLine("    <tr><td colspan=8><hr></tr></td>")
+            sw.WriteLine("    <tr><td colspan=8><hr></td></tr>")
 
             ' Data load start
             curGenre = Nothing
@@ -833,12 +833,12 @@ Public Class Parameters
             sw.WriteLine("                    <td class=subtitle align=left>" & String.Format(textRes.GetString("TXT_TOTAL_SIZE")) & " &nbsp;</td>")
             sw.WriteLine("                    <td class=subtitle align=left>" & totalSize.ToString("#,##0") & " KB</td>")
             sw.WriteLine("                </tr>")
-            sw.WriteLine("            </table")
+            sw.WriteLine("            </table>")
             sw.WriteLine("        </td>")
             sw.WriteLine("    </tr>")
             ' End of summary block
 
-            sw.WriteLine("    <tr><td><hr></tr></td>")
+            sw.WriteLine("    <tr><td><hr></td></tr>")
             sw.WriteLine("    <tr>")
             sw.WriteLine("        <td colspan=8 class=subtitle>")
             sw.WriteLine("            <div style=""font-size: xx-small;"">")
@@ -847,7 +847,7 @@ Public Class Parameters
             sw.WriteLine("            </div>")
             sw.WriteLine("        </td>")
             sw.WriteLine("    </tr>")
-            sw.WriteLine("    <tr><td><hr></tr></td>")
+            sw.WriteLine("    <tr><td><hr></td></tr>")
             sw.WriteLine("</table>")
 
             ' Load the default records, with genre, artist and album levels depending on the options in the parameters file

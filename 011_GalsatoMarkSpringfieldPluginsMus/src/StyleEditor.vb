@@ -80,7 +80,7 @@ Public Class StyleEditor
         m_dtbBox.Rows.Add(New Object() {textRes.GetString("TXT_TRACK"), TRACK})
         m_dtbBox.Rows.Add(New Object() {textRes.GetString("TXT_SIZE"), FONTSIZE})
         m_dtbBox.Rows.Add(New Object() {textRes.GetString("TXT_RATING"), RATING})
-        m_dtbBox.Rows.Add(New Object() {textRes.GetString("TEXT_PLAYCOUNT"), PLAYCOUNT})
+        m_dtbBox.Rows.Add(New Object() {textRes.GetString("TXT_PLAYCOUNT"), PLAYCOUNT})
         cboItems.DataSource = m_dtbBox
         cboItems.DisplayMember = "itemname"
         cboItems.ValueMember = "itemnum"

@@ -96,7 +96,7 @@ Partial Public Class NoteEditor
                 'Get the filename without the extension
                 Dim fileName As String
                 Dim noteFile As String = dlgOpenFile.FileName
-                Dim index As Integer = noteFile.LastIndexOf("\")
+                Dim index As Integer = noteFile.LastIndexOf(IO.Path.DirectorySeparatorChar)
                 If index > -1 Then
                     fileName = noteFile.Substring(index + 1)
                 Else
