@@ -543,9 +543,9 @@ Public Class Note
       strContentsType = "Notes\"
     End If
 
-    ' Unlike the other contact paths, this one adds the product folder only when IncludeAppFolder
-    ' is true.
-    If blnIncludeAppFolder Then
+    ' Contacts always sit under the product folder, as the other contact paths have it; notes
+    ' only when IncludeAppFolder is true.
+    If blnIncludeAppFolder OrElse NotesAsContacts Then
       strFilePath = iPodDriveLetter & strContentsType & Application.ProductName & "\" & NoteDir
     Else
       strFilePath = iPodDriveLetter & strContentsType & NoteDir
@@ -560,8 +560,8 @@ Public Class Note
         drFolder = dtFolders.NewRow
 
         ' GetDirectories returns full paths without a trailing separator, so the text after the
-        ' last backslash is the folder name.
-        Dim lastIndex As Integer = dirPath.LastIndexOf("\")
+        ' last separator is the folder name.
+        Dim lastIndex As Integer = dirPath.LastIndexOf(IO.Path.DirectorySeparatorChar)
 
         If lastIndex > -1 Then
           dirName = dirPath.Substring(lastIndex + 1)
@@ -622,7 +622,7 @@ Public Class Note
           Try
             If tempString = "PRODID:" & Application.ProductName Then
 
-              lastIndex = filePath.LastIndexOf("\")
+              lastIndex = filePath.LastIndexOf(IO.Path.DirectorySeparatorChar)
 
               fileName = filePath.Substring(lastIndex + 1)
 
@@ -678,7 +678,7 @@ Public Class Note
         ' Each subfolder is listed as one multipart note, titled by its folder name.
         For Each dirPath In dirs
 
-          lastIndex = dirPath.LastIndexOf("\")
+          lastIndex = dirPath.LastIndexOf(IO.Path.DirectorySeparatorChar)
 
           If lastIndex > -1 Then
             fileName = dirPath.Substring(lastIndex + 1)
@@ -712,7 +712,7 @@ Public Class Note
 
           reader.Close()
 
-          lastIndex = filePath.LastIndexOf("\")
+          lastIndex = filePath.LastIndexOf(IO.Path.DirectorySeparatorChar)
 
           If lastIndex > -1 Then
             fileName = filePath.Substring(lastIndex + 1)

@@ -429,8 +429,9 @@ Public Class SongBrowserControl
             Me.grdSongs.DataSource = dv
 
             ' This relies on the grid's child controls being ordered horizontal bar at 0 and
-            ' vertical bar at 1. Mono's DataGrid keeps its bars out of Controls, so there is nothing to enable.
-            If Me.grdSongs.Controls.Count > 1 Then
+            ' vertical bar at 1. Mono's DataGrid holds its edit box and only the bars it needs there,
+            ' already enabled, so the step runs only when both bars sit in those places.
+            If Me.grdSongs.Controls.Count > 1 AndAlso TypeOf Me.grdSongs.Controls(1) Is VScrollBar AndAlso TypeOf Me.grdSongs.Controls(0) Is HScrollBar Then
             vsb = Me.grdSongs.Controls(1)
             hsb = Me.grdSongs.Controls(0)
 

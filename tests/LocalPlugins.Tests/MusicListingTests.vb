@@ -1,0 +1,97 @@
+Imports Galsato.Mark.Springfield.Plugins.MusicListingPlugin
+
+Public Class MusicListingTests
+  Private ReadOnly player As New Player
+  Private ReadOnly plugin As MusicListing = Host(New MusicListing, player.Drive)
+  Private ReadOnly out As String = player.PcFolder("out")
+
+  Private Function Shown() As IEnumerable(Of String)
+    Return CType(Find(Of DataGrid)(plugin, "grdSongs").DataSource, DataView).Cast(Of DataRowView).Select(Function(r) r("title").ToString)
+  End Function
+
+  Private Sub Pick(ByVal list As ListControl, ByVal text As String)
+    Dim index As Integer = Enumerable.Range(0, CType(list.DataSource, DataTable).Rows.Count).First(Function(i) list.GetItemText(CType(list.DataSource, DataTable).DefaultView(i)) = text)
+    If TypeOf list Is ListBox Then
+      CType(list, ListBox).ClearSelected()
+      CType(list, ListBox).SetSelected(index, True)
+    Else
+      CType(list, ComboBox).SelectedIndex = index
+    End If
+  End Sub
+
+  Private Function Export(ByVal format As String, ByVal file As String, ByVal ParamArray columns() As String) As Action(Of Form)
+    Return Fill(Sub(f)
+                  Find(Of RadioButton)(f, format).Checked = True
+                  Find(Of TextBox)(f, "txtDestination").Text = Path.Combine(out, file)
+                  Dim list As CheckedListBox = Find(Of CheckedListBox)(f, "clbElements")
+                  For i As Integer = 0 To list.Items.Count - 1
+                    list.SetItemChecked(i, columns.Length = 0 OrElse columns.Contains(list.Items(i).ToString))
+                  Next
+                End Sub, "btnOK")
+  End Function
+
+  <Fact>
+  Public Sub BrowsingFiltersByPlaylistGenreArtistAndAlbum()
+    Assert.Equal({"Grid Lines", "Morning Tide", "Paper Boats"}, Shown)
+    Pick(Find(Of ComboBox)(plugin, "cboPlaylist"), "Favourites")
+    Assert.Equal({"Morning Tide", "Paper Boats"}, Shown)
+    Pick(Find(Of ListBox)(plugin, "lstGenre"), "Jazz")
+    Assert.Equal({"Paper Boats"}, Shown)
+    Pick(Find(Of ListBox)(plugin, "lstGenre"), "All (2 Genres)")
+    Pick(Find(Of ListBox)(plugin, "lstArtist"), "Harbour Lights")
+    Assert.Equal({"Morning Tide"}, Shown)
+    Pick(Find(Of ListBox)(plugin, "lstAlbum"), "Salt")
+    Assert.Equal({"Morning Tide"}, Shown)
+    Assert.True(AllAnswered)
+  End Sub
+
+  <Fact>
+  Public Sub CreateListingWritesEveryFormatWithTheChosenColumns()
+    Pick(Find(Of ComboBox)(plugin, "cboPlaylist"), "Favourites")
+    Find(Of Button)(plugin, "btnSelectAll").PerformClick()
+    Dim done As Action(Of Form) = Reply(DialogResult.OK)
+    Answer(Export("radFormatHTMLStatic", "list.html"), done, Export("radFormatHTMLTree", "tree.html"), done,
+           Export("radFormatText", "list.txt"), done, Export("radFormatCSV", "list.csv", "Artist", "Title"), done, Click("btnCancel"))
+    plugin.CustomButton1Clicked()
+    Assert.True(AllAnswered)
+    Assert.Equal(Enumerable.Repeat("The listing has been created.", 4), Messages)
+    Assert.Contains("<td class=song>&nbsp;&nbsp;Paper Boats</td>", File.ReadAllText(Path.Combine(out, "list.html")))
+    Assert.Contains("expandAll()", File.ReadAllText(Path.Combine(out, "tree.html")))
+    Assert.Contains("Genre: Jazz", File.ReadAllLines(Path.Combine(out, "list.txt")))
+    Assert.Equal({"""Artist"",""Title""", """Harbour Lights"",""Morning Tide""", """Mira Okafor"",""Paper Boats"""}, File.ReadAllLines(Path.Combine(out, "list.csv")))
+  End Sub
+
+  <Fact>
+  Public Sub StyleEditorPreviewWritesTheStyledListing()
+    Environment.CurrentDirectory = out
+    Find(Of Button)(plugin, "btnSelectAll").PerformClick()
+    ' Preview then opens the file with the desktop's opener; where there is none, the error
+    ' shows in a message box, which Ui closes.
+    Answer(Click("btnStyleEditor"), Fill(Sub(f) Find(Of TextBox)(f, "txtListTitle").Text = "Songs for the Road", "btnPreview"), Click("btnOK"), Click("btnCancel"))
+    plugin.CustomButton1Clicked()
+    Assert.Empty(Unanswered)
+    Dim preview As String = File.ReadAllText(Path.Combine(out, "ExportPreview.html"))
+    Assert.Contains("<title>Songs for the Road</title>", preview)
+    Assert.Contains("Grid Lines", preview)
+  End Sub
+
+  <Fact>
+  Public Sub NoTickedSongGivesTheMessage()
+    Answer(Reply(DialogResult.OK))
+    plugin.CustomButton1Clicked()
+    Assert.Equal({"No songs are selected. Tick the songs to list in the song browser first."}, Messages)
+    Assert.True(AllAnswered)
+  End Sub
+
+  <Fact>
+  Public Sub NoDestinationOrNoColumnGivesTheMessage()
+    Find(Of Button)(plugin, "btnSelectAll").PerformClick()
+    Answer(Fill(Sub(f) Find(Of TextBox)(f, "txtDestination").Text = "", "btnOK"), Reply(DialogResult.OK),
+           Export("radFormatCSV", "list.csv", "none"), Reply(DialogResult.OK), Click("btnCancel"))
+    plugin.CustomButton1Clicked()
+    Assert.Equal({"Please enter the file to save the listing to.", "Please check at least one element to include in the listing."}, Messages)
+    Assert.False(File.Exists(Path.Combine(out, "list.csv")))
+    Assert.True(AllAnswered)
+  End Sub
+
+End Class
