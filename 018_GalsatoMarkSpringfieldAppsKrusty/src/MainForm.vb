@@ -280,6 +280,49 @@ nextitem:
 			PlugIn_MessageStop()
 		End Try
 	End Sub
+
+	''' <summary>
+	''' Creates one plugin from its DLL in the Plugins folder, hands it the player state, wires its
+	''' events and adds it to plugins, with a group button for its Category. Only the counted loop
+	''' in LoadPlugins calls this, so the plugin limit holds.
+	''' </summary>
+	Private Sub AddPlugin(ByVal AssemblyPath As String, ByVal ClassName As String)
+		Dim newPlugin As BasePlugin = CType(System.Reflection.Assembly.LoadFrom(AssemblyPath).CreateInstance(ClassName), BasePlugin)
+		newPlugin.iPodDrive = iPodDriveLetter
+		newPlugin.iPodName = iPodName
+		newPlugin.iPodMounted = iPodMounted
+		' iPod wants the drive without its trailing separator: "E:\" gives "E:".
+		If iPodMounted Then
+			newPlugin.iPodType = New iPod(iPodDriveLetter.Substring(0, iPodDriveLetter.Length - 1)).iPodType
+		End If
+		newPlugin.MainForm = Me
+		newPlugin.ShowPreview = Convert.ToBoolean(New SettingsDB().GetSetting(Application.ProductName, "ShowPreview", "True"))
+		newPlugin.Dock = DockStyle.Fill
+		AddHandler newPlugin.ProgressStart, AddressOf Me.PlugIn_ProgressStart
+		AddHandler newPlugin.ProgressUpdate, AddressOf Me.PlugIn_ProgressUpdate
+		AddHandler newPlugin.ProgressStop, AddressOf Me.PlugIn_ProgressStop
+		AddHandler newPlugin.MessageStart, AddressOf Me.PlugIn_MessageStart
+		AddHandler newPlugin.MessageUpdate, AddressOf Me.PlugIn_MessageUpdate
+		AddHandler newPlugin.MessageStop, AddressOf Me.PlugIn_MessageStop
+		AddHandler newPlugin.DownloadStart, AddressOf Me.PlugIn_DownloadStart
+		AddHandler newPlugin.DownloadUpdate, AddressOf Me.PlugIn_DownloadUpdate
+		newPlugin.iPodChanged()
+		plugins.Add(newPlugin)
+
+		' One group button per category, kept across reloads; TabIndex orders the groups as first
+		' seen.
+		Dim c As Control
+		For Each c In pnlPlugins.Controls
+			If TypeOf c Is Button AndAlso c.Text = newPlugin.Category Then
+				Exit Sub
+			End If
+		Next
+		Dim groupButton As New Button
+		groupButton.Text = newPlugin.Category
+		groupButton.TabIndex = pnlPlugins.Controls.Count
+		AddHandler groupButton.Click, AddressOf GroupButton_Click
+		pnlPlugins.Controls.Add(groupButton)
+	End Sub
 #End Region
 
 #Region " Button/Plugin Display "
