@@ -82,6 +82,7 @@ Public Class OutlookCalendar
         Dim enIncludeFuture As Double
         Dim bIncludeRecurring As Boolean
         Dim bIncludePast As Boolean
+        Dim bFailMessage As Boolean
         Dim dtEndDate As Date
         Dim dtStartDate As Date
         Dim oFolder As Outlook.MAPIFolder
@@ -135,6 +136,8 @@ Public Class OutlookCalendar
                 "Outlook Calendar", "IncludePastAppointments", "false"))
                 bIncludeRecurring = Boolean.Parse(myIniSettings.GetSetting( _
                 "Outlook Calendar", "IncludeRecurringAppointments", "true"))
+                bFailMessage = Boolean.Parse(myIniSettings.GetSetting( _
+                "Outlook Calendar", "FailMessage", "true"))
                 ' A value of 0 means two years ahead. A non-numeric setting throws, the outer
                 ' catch reports it, and the method returns 0.
                 enIncludeFuture = Convert.ToDouble(myIniSettings.GetSetting( _
@@ -445,9 +448,9 @@ Public Class OutlookCalendar
                                                         'continues on with the rest of the user's data
                                                         If Not ex.InnerException Is Nothing Then
                                                         End If
-                                                        ' Each failed item shows a modal message, and the
-                                                        ' loop then goes on with the next item.
-                                                        MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                                        ' With FailMessage each failed item shows a modal
+                                                        ' message, and the loop then goes on with the next item.
+                                                        If bFailMessage Then MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                                     End Try
                                                 End If
                                             End If
@@ -456,7 +459,7 @@ Public Class OutlookCalendar
                                             'process continues on with the rest of the user's data
                                             If Not ex.InnerException Is Nothing Then
                                             End If
-                                            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                            If bFailMessage Then MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                         End Try
                                     Else
                                         'Operation was canceled
@@ -471,16 +474,15 @@ Public Class OutlookCalendar
 
                                 ' A failure at this level skips the rest of the current folder
                                 ' only.
-                                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                If bFailMessage Then MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                             End Try
                         Else
                             'Operation was canceled
                             Exit For
                         End If
                     Next
-                    ' Reached only when at least one folder is checked. If no items were
-                    ' appended, the file holds just the closing tag.
-                    If Not Preview AndAlso Not bSingleFile Then
+                    ' Reached only when at least one folder is checked, in the writing pass.
+                    If Not Preview AndAlso Not CountOnly AndAlso Not bSingleFile Then
                         'write combined calendar data to file
                         Dim swiFile As StreamWriter
                         swiFile = New StreamWriter(sFileName, False, System.Text.Encoding.UTF8)
@@ -529,8 +531,7 @@ Public Class OutlookCalendar
         sPleaseWait = textRes.GetString("MSG_CHECKING")
         MyBase.OnMessageStart(sSynchronizing, sPleaseWait, True)
         ' This counting pass also runs with Preview False. It already clears earlier calendars
-        ' from the player and, in combined mode, writes a file holding only the closing tag.
-        ' The second pass overwrites that file; if the count is zero, the file stays as it is.
+        ' from the player; the second pass writes the new ones.
         Dim iTransferNumber As Integer = ProcessAppointments(False, True)
         MyBase.OnMessageStop()
 

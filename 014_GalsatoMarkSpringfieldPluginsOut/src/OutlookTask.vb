@@ -406,6 +406,7 @@ Public Class OutlookTask
                                 ' The combined file is always rewritten, even when no task was
                                 ' collected; it then holds a calendar with no VTODO. WriteLine
                                 ' adds one extra blank line after the last task.
+                                If Not Directory.Exists(strTasksFolder) Then Directory.CreateDirectory(strTasksFolder)
                                 Dim swCombined As New StreamWriter(strTasksSingleFile, False, Encoding.UTF8)
 
                                 swCombined.WriteLine("BEGIN:VCALENDAR")

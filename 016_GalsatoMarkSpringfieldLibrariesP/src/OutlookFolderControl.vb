@@ -213,7 +213,7 @@ Partial Public Class OutlookFolderControl
 
                 RaiseEvent FolderSelectionChanged()
             Catch ex As Exception
-                LogFile.WriteLog("OutlookContact", ex.Message, True, True)
+                LogFile.WriteLog("OutlookFolderControl.trvFolders_AfterCheck", ex.Message, True, True)
             End Try
         End If
     End Sub
