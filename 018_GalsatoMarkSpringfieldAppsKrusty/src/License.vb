@@ -125,7 +125,7 @@ Public Class License
 						' XOR with the same constant used in SetupTrial restores the raw file
 						' time.
 						lngTimeStamp = (lngTimeStamp Xor TRIAL_TIME_XOR_VALUE)
-						dtm = DateTime.FromFileTimeUtc(lngTimeStamp)
+						dtm = DateTime.FromFileTime(lngTimeStamp)
 						Return dtm
 					End If
 					Return DateTime.MinValue
