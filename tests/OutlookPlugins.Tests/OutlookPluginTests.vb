@@ -26,6 +26,7 @@ Public Class OutlookPluginTests
       "<folder name=""Inbox"" type=""olMailItem"">" &
       $"<mail subject=""Hello"" received=""{day.AddDays(-1):s}"">Hi there</mail>" &
       $"<mail subject=""Ancient"" received=""{day.AddDays(-100):s}"">Long ago</mail></folder>" &
+      "<folder name=""Holidays"" type=""olAppointmentItem"" />" &
       "<folder name=""Calendar"" type=""olAppointmentItem"">" &
       $"<appointment subject=""Dentist"" location=""High St"" start=""{day.AddDays(1).AddHours(10):s}"" end=""{day.AddDays(1).AddHours(11):s}"" reminder=""15"">Bring forms</appointment>" &
       $"<appointment subject=""Standup"" start=""{day.AddDays(1).AddHours(9):s}"" end=""{day.AddDays(1).AddHours(9.25):s}"" recurEveryDays=""1"" recurCount=""2"" />" &
@@ -135,6 +136,23 @@ Public Class OutlookPluginTests
     plugin.Synchronize()
     plugin.RemoveDataFromiPod()
     Assert.Empty(Directory.GetFiles(Drive & "Calendars", "*", SearchOption.AllDirectories))
+  End Sub
+
+  <Fact>
+  Public Sub CalendarSyncWithNothingInRangeWritesNoFile()
+    Dim plugin = Open(New OutlookCalendarPlugin.OutlookCalendar)
+    Check(plugin, "Holidays")
+    plugin.Synchronize()
+    Assert.Empty(Directory.GetFiles(Drive & "Calendars", "*", SearchOption.AllDirectories))
+  End Sub
+
+  <Fact>
+  Public Sub TaskSyncMakesTheCalendarsFolderWhenMissing()
+    Directory.Delete(Drive & "Calendars")
+    Dim plugin = Open(New OutlookTaskPlugin.OutlookTask)
+    Check(plugin, "Tasks")
+    plugin.Synchronize()
+    Assert.Single(Directory.GetFiles(Drive & "Calendars", "Tasks_*.ics"))
   End Sub
 
   <Fact>
