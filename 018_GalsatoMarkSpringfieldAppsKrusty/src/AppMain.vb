@@ -149,7 +149,7 @@ Public Class AppMain
                         ' Entries whose path contains WinPP.sys are not carried over and go away
                         ' with the old folder.
                         If entry.IndexOf("WinPP.sys") = -1 Then
-                           Dim pos As Integer = entry.LastIndexOf("\")
+                           Dim pos As Integer = entry.LastIndexOf(IO.Path.DirectorySeparatorChar)
                            Dim newEntry As String = newMyDocPodPlus & "\" & entry.Substring(pos + 1)
                            If System.IO.Directory.Exists(entry) Then
                               ' Folders are moved, but files are copied without overwrite, so a

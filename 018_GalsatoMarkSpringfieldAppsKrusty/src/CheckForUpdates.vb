@@ -243,7 +243,7 @@ Public Class CheckForUpdates
 						Try
 							filterString = "id = " + id
 							dataRows = Me.availableUpdates.Select(filterString)
-							If dataRows.GetLength(0) > 0 Then
+							If dataRows.GetLength(0) > 0 AndAlso System.Convert.ToBoolean(dataRows(0)("canuse")) Then
 								downloadURL = dataRows(0)("downloadurl").ToString
 								pos = downloadURL.LastIndexOfAny(New Char() {"\"c, "/"c})
 								If pos > -1 Then

@@ -41,6 +41,10 @@ Public Class MainForm
 	''' Set by SyncAll so the stop handlers leave the message window open.
 	''' </summary>
 	Private keepMessageWindow As Boolean = False
+	''' <summary>
+	''' The plugin that Sync All is running, which the message window's Cancel goes to.
+	''' </summary>
+	Private syncingPlugin As BasePlugin
 	Private splashScreen As Splash
 
 #Region " Windows Form Designer generated code "
@@ -95,7 +99,7 @@ Public Class MainForm
 				Dim updateFile As String
 				For Each updateFile In files
 					Try
-						Dim slashLoc As Integer = updateFile.LastIndexOf("\")
+						Dim slashLoc As Integer = updateFile.LastIndexOf(IO.Path.DirectorySeparatorChar)
 						' Example: "C:\App\Updates\a.dll" gives "a.dll".
 						Dim newfile As String = updateFile.Substring(slashLoc + 1)
 						newfile = Application.StartupPath & "\Plugins\" & newfile
@@ -198,26 +202,27 @@ Public Class MainForm
 			If lvwPlugins.Items.Count > 0 AndAlso lvwPlugins.SelectedItems.Count > 0 Then
 				SelectedTypeName = CType(lvwPlugins.SelectedItems(0).Tag, BasePlugin).GetType.ToString
 			End If
-			Dim temp As ListViewItem
+			Dim temp As BasePlugin
 			' Handlers come off the old instances before Dispose, so disposed plugins can no
 			' longer call into this form.
-			For Each temp In lvwPlugins.Items
-				RemoveHandler CType(temp.Tag, BasePlugin).ProgressStart, AddressOf Me.PlugIn_ProgressStart
-				RemoveHandler CType(temp.Tag, BasePlugin).ProgressUpdate, AddressOf Me.PlugIn_ProgressUpdate
-				RemoveHandler CType(temp.Tag, BasePlugin).ProgressStop, AddressOf Me.PlugIn_ProgressStop
-				RemoveHandler CType(temp.Tag, BasePlugin).MessageStart, AddressOf Me.PlugIn_MessageStart
-				RemoveHandler CType(temp.Tag, BasePlugin).MessageUpdate, AddressOf Me.PlugIn_MessageUpdate
-				RemoveHandler CType(temp.Tag, BasePlugin).MessageStop, AddressOf Me.PlugIn_MessageStop
-				RemoveHandler CType(temp.Tag, BasePlugin).DownloadStart, AddressOf Me.PlugIn_DownloadStart
-				RemoveHandler CType(temp.Tag, BasePlugin).DownloadUpdate, AddressOf Me.PlugIn_DownloadUpdate
-				CType(temp.Tag, BasePlugin).Dispose()
+			For Each temp In plugins
+				RemoveHandler temp.ProgressStart, AddressOf Me.PlugIn_ProgressStart
+				RemoveHandler temp.ProgressUpdate, AddressOf Me.PlugIn_ProgressUpdate
+				RemoveHandler temp.ProgressStop, AddressOf Me.PlugIn_ProgressStop
+				RemoveHandler temp.MessageStart, AddressOf Me.PlugIn_MessageStart
+				RemoveHandler temp.MessageUpdate, AddressOf Me.PlugIn_MessageUpdate
+				RemoveHandler temp.MessageStop, AddressOf Me.PlugIn_MessageStop
+				RemoveHandler temp.DownloadStart, AddressOf Me.PlugIn_DownloadStart
+				RemoveHandler temp.DownloadUpdate, AddressOf Me.PlugIn_DownloadUpdate
+				temp.Dispose()
 			Next
 			lvwPlugins.Items.Clear()
-			' The current plugin is disposed as well, because lvwPlugins holds only the open
-			' group's plugins.
-			If Not currentPlugin Is Nothing Then
-				currentPlugin.Dispose()
-			End If
+			' Every plugin, of every group, was disposed above; AddPlugin makes the group buttons
+			' again for the plugins that load.
+			currentPlugin = Nothing
+			For Each groupButton As Button In pnlPlugins.Controls.OfType(Of Button).ToList
+				groupButton.Dispose()
+			Next
 			plugins.Clear()
 			Dim row As DataRow
 			For Each row In dt.Rows
@@ -309,8 +314,7 @@ nextitem:
 		newPlugin.iPodChanged()
 		plugins.Add(newPlugin)
 
-		' One group button per category, kept across reloads; TabIndex orders the groups as first
-		' seen.
+		' One group button per category; TabIndex orders the groups as first seen.
 		Dim c As Control
 		For Each c In pnlPlugins.Controls
 			If TypeOf c Is Button AndAlso c.Text = newPlugin.Category Then
@@ -419,7 +423,7 @@ nextitem:
 			Try
 				strVersions = strAppVersion.Split(CType(".", Char))
 				strReqVersions = RequiredVersion.Split(CType(".", Char))
-				For temp = 0 To strVersions.GetLength(0)
+				For temp = 0 To strVersions.GetLength(0) - 1
 					intVersion = Convert.ToInt32(strVersions(temp))
 					intReqVersion = Convert.ToInt32(strReqVersions(temp))
 
@@ -465,7 +469,7 @@ nextitem:
 		If Not myMessageWindow Is Nothing Then
 			myMessageWindow.Message = Message
 			' Values at or above OverallProgressMax are pinned to it.
-			If CurrentValue < myMessageWindow.OverallProgressMax Then
+			If CurrentValue < myMessageWindow.OverallProgressMax AndAlso CurrentValue >= myMessageWindow.OverallProgressMin Then
 				myMessageWindow.OverallProgressValue = CurrentValue
 			ElseIf CurrentValue < myMessageWindow.OverallProgressMin Then
 				myMessageWindow.OverallProgressValue = myMessageWindow.OverallProgressMin
@@ -522,6 +526,7 @@ nextitem:
 	''' </summary>
 	Private Sub PlugIn_DownloadStart(ByVal FileSize As Integer)
 		If Not myMessageWindow Is Nothing Then
+			myMessageWindow.DisplayCurrentProgressBar = True
 			myMessageWindow.CurrentProgressMin = 0
 			myMessageWindow.CurrentProgressMax = FileSize
 			myMessageWindow.CurrentProgressValue = 0
@@ -737,6 +742,7 @@ nextitem:
 
 	Private Sub SyncPlugin()
 		If Not currentPlugin Is Nothing AndAlso currentPlugin.CanSync Then
+			currentPlugin.ProgressCancelled = False
 			currentPlugin.Synchronize()
 		End If
 	End Sub
@@ -814,11 +820,11 @@ nextitem:
 
 	Private Sub tlbMain_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tlbMain.ButtonClick
 		If e.Button Is tbbAdd Then
-			currentPlugin.AddButtonClicked()
+			currentPlugin?.AddButtonClicked()
 		ElseIf e.Button Is tbbEdit Then
-			currentPlugin.EditButtonClicked()
+			currentPlugin?.EditButtonClicked()
 		ElseIf e.Button Is tbbRemove Then
-			currentPlugin.RemoveButtonClicked()
+			currentPlugin?.RemoveButtonClicked()
 		ElseIf e.Button Is tbbSettings Then
 			ShowPluginSettings()
 		ElseIf e.Button Is tbbPreference Then
@@ -830,12 +836,17 @@ nextitem:
 		ElseIf e.Button Is tbbEject Then
 			EjectiPod()
 		ElseIf e.Button Is tbbCustom1 Then
-			currentPlugin.CustomButton1Clicked()
+			currentPlugin?.CustomButton1Clicked()
 		End If
 	End Sub
 
 	Private Sub myMessageWindow_CancelClicked() Handles myMessageWindow.CancelClicked
-		currentPlugin.ProgressCancelled = True
+		' During Sync All the plugin that syncs is not currentPlugin.
+		If Not syncingPlugin Is Nothing Then
+			syncingPlugin.ProgressCancelled = True
+		ElseIf Not currentPlugin Is Nothing Then
+			currentPlugin.ProgressCancelled = True
+		End If
 		If Not CheckForUpdatesForm Is Nothing Then
 			CheckForUpdatesForm.ProgressCancelled = True
 		End If
@@ -862,6 +873,8 @@ nextitem:
 							Dim mySettingsDB As New SettingsDB
 							Dim SyncIncludePlugin As Object = Convert.ToBoolean(mySettingsDB.GetSetting(thisPlugin.Name, "IncludeInSyncAll", "True"))
 							If CBool(SyncIncludePlugin) Then
+								syncingPlugin = thisPlugin
+								thisPlugin.ProgressCancelled = False
 								thisPlugin.Synchronize()
 							End If
 						End If
@@ -876,7 +889,8 @@ nextitem:
 			Catch ex As Exception
 				LogFile.WriteLog("MainForm.SyncAll", ex.Message, True, True)
 			Finally
-				DisplayPlugin(currentPlugin)
+				syncingPlugin = Nothing
+				If Not currentPlugin Is Nothing Then DisplayPlugin(currentPlugin)
 				keepMessageWindow = False
 				PlugIn_ProgressStop()
 			End Try
@@ -977,7 +991,7 @@ nextitem:
 					Dim thisPlugin As BasePlugin
 					For Each thisPlugin In plugins
 						If thisPlugin.CanSync Then
-							PlugIn_MessageUpdate(String.Format(textRes.GetString("MSG_REMOVING_DATA"), thisPlugin.Name))
+							PlugIn_MessageUpdate(String.Format(textRes.GetString("MSG_REMOVING_DATA"), thisPlugin.Caption))
 							DisplayPlugin(thisPlugin)
 							thisPlugin.RemoveDataFromiPod()
 						End If
@@ -986,7 +1000,7 @@ nextitem:
 			Catch ex As Exception
 				LogFile.WriteLog("MainForm.mnuRemoveAllData", ex.Message, True, True)
 			Finally
-				DisplayPlugin(currentPlugin)
+				If Not currentPlugin Is Nothing Then DisplayPlugin(currentPlugin)
 				PlugIn_MessageStop()
 			End Try
 		End If
@@ -1083,7 +1097,7 @@ nextitem:
 	''' </summary>
 	Protected Overrides Sub WndProc(ByRef m As Message)
 		If m.Msg = &H112 Then
-			Dim command As Integer = m.WParam.ToInt32
+			Dim command As Integer = m.WParam.ToInt32 And &HFFF0
 			If command = &HF060 Then
 				closeXClicked = True
 			End If

@@ -120,7 +120,8 @@ Public Class Preferences
             cboRegion.ValueMember = "Code"
             Try
                 'Select the current culture
-                cboRegion.SelectedValue = Threading.Thread.CurrentThread.CurrentCulture
+                cboRegion.SelectedValue = Threading.Thread.CurrentThread.CurrentCulture.Name
+                If cboRegion.SelectedIndex = -1 Then cboRegion.SelectedValue = "en-US"
             Catch ex As Exception
                 'In case the current culture was'nt in the list, select United States
                 cboRegion.SelectedValue = "en-US"

@@ -1,22 +1,8 @@
-Imports Microsoft.Win32
-
 ''' <summary>The trial and registration rules that AppMain.Main applies to a release.</summary>
 Public Class LicenseTests
 
   Shared Sub New()
     Isolate()
-  End Sub
-
-  ''' <summary>
-  ''' Takes away the trial record (file and registry), so the next start is a first run. The
-  ''' registry is the tests' own: test.runsettings gives them a HOME of their own.
-  ''' </summary>
-  Private Shared Sub ForgetTrial()
-    File.Delete(Path.Combine(Application.UserAppDataPath, "WinPP.sys"))
-    Dim software As RegistryKey = Registry.CurrentUser.OpenSubKey("Software", True)
-    For Each name As String In software.GetSubKeyNames
-      software.DeleteSubKeyTree(name)
-    Next
   End Sub
 
   <Fact>

@@ -6,9 +6,7 @@ Public Class StartTests
   End Sub
 
   Public Sub New()
-    AppMain.IsBeta = False
-    AppMain.IsRegistered = False
-    AppMain.IsTrial = True
+    FirstRunInTrial()
   End Sub
 
   <Fact>
