@@ -165,7 +165,7 @@ Public Class Horoscope
             OnProgressStart(textRes.GetString("MSG_SYNCING"), "", 0, selectedCount, x, True)
 
             'remove notes
-            PluginLibrary.Note.DeleteNoteDirectory(iPodDrive, "Horoscopes")
+            If Not Preview Then PluginLibrary.Note.DeleteNoteDirectory(iPodDrive, "Horoscopes")
 
             'when we have a preview, we only get 1 horoscope for a single sign
             If Preview Then

@@ -327,6 +327,8 @@ Public Class Internet
 
       'Finally, read in the data and exit
       webData = reader.ReadToEnd()
+      ' Closing frees the connection; unclosed responses use up the two a host allows.
+      response.Close()
       ' Stored before the Finally sets downloadComplete, so the waiting loop never returns
       ' before the data is in place.
       downloadData = webData

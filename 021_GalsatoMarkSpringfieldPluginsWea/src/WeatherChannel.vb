@@ -492,10 +492,10 @@ Public Class WeatherChannel
               End If
 
             Else
-              MessageBox.Show(textRes.GetString("ERR_INVALID_LOCATION"), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+              MessageBox.Show(String.Format(textRes.GetString("ERR_FORECAST_NA"), Description), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
           Else
-            MessageBox.Show(String.Format(textRes.GetString("ERR_FORECAST_NA"), Me.Location), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(textRes.GetString("ERR_INVALID_LOCATION"), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
           End If
         Else
           MessageBox.Show(weather.Substring(6), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
