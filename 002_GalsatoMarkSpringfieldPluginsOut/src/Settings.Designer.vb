@@ -141,6 +141,7 @@ Partial Class Settings
         Me.Controls.Add(Me.chkFailMessage)
         Me.Controls.Add(Me.grpFuture)
         Me.Name = "Settings"
+        Me.Size = New System.Drawing.Size(392, 256)
         CType(Me.nudFutureDays, System.ComponentModel.ISupportInitialize).EndInit()
         Me.grpFuture.ResumeLayout(False)
         CType(Me.nudPastDays, System.ComponentModel.ISupportInitialize).EndInit()

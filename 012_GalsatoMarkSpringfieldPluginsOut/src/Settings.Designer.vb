@@ -65,6 +65,7 @@ Partial Class Settings
         Me.Controls.Add(Me.nudPastDays)
         Me.Controls.Add(Me.label3)
         Me.Name = "Settings"
+        Me.Size = New System.Drawing.Size(384, 128)
         CType(Me.nudPastDays, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 

@@ -74,6 +74,7 @@ Partial Class Settings
         Me.Controls.Add(Me.chkSingleFiles)
         Me.Controls.Add(Me.chkIncludeCompletedTasks)
         Me.Name = "Settings"
+        Me.Size = New System.Drawing.Size(392, 144)
         Me.ResumeLayout(False)
 
     End Sub
