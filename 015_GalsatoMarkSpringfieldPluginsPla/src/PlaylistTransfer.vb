@@ -116,7 +116,7 @@ Public Class PlaylistTransfer
 
                 ' Playlists are matched by name, so a second transfer reuses the playlist made by
                 ' the first instead of creating a duplicate.
-                iTUserPlaylist = CType(iTSourcePlaylists.ItemByName(iPodPlaylistName), IITUserPlaylist)
+                iTUserPlaylist = TryCast(iTSourcePlaylists.ItemByName(iPodPlaylistName), IITUserPlaylist)
                 If iTUserPlaylist Is Nothing Then iTUserPlaylist = CType(iTApp.CreatePlaylist(iPodPlaylistName), IITUserPlaylist)
                 ' An existing smart playlist with this name is skipped, because its contents come
                 ' from its rules rather than from added tracks.

@@ -429,8 +429,9 @@ Public Class SongBrowserControl
             Me.grdSongs.DataSource = dv
 
             ' This relies on the grid's child controls being ordered horizontal bar at 0 and
-            ' vertical bar at 1. Mono's DataGrid keeps its bars out of Controls, so there is nothing to enable.
-            If Me.grdSongs.Controls.Count > 1 Then
+            ' vertical bar at 1. Mono's DataGrid keeps its bars out of Controls (it may hold its edit
+            ' boxes there), so there is nothing to enable.
+            If Me.grdSongs.Controls.Count > 1 AndAlso TypeOf Me.grdSongs.Controls(1) Is VScrollBar Then
             vsb = Me.grdSongs.Controls(1)
             hsb = Me.grdSongs.Controls(0)
 
