@@ -13,8 +13,12 @@ Public Class WebServer
 
   Private ReadOnly server As Process
   Public ReadOnly Port As Integer
+  ''' <summary>This run's folder: its settings and plugin data (cfg) and its players.</summary>
+  Public Shared ReadOnly RunFolder As String = Path.Combine(Path.GetTempPath(), "webtests", Guid.NewGuid().ToString("N"))
 
   Public Sub New()
+    ' Settings and plugin data of this run in a folder of their own (Mono reads this each time).
+    Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(RunFolder, "cfg"))
     Dim root As String = AppDomain.CurrentDomain.BaseDirectory
     Do Until File.Exists(Path.Combine(root, "stubs", "web", "server.py"))
       root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
@@ -28,12 +32,12 @@ Public Class WebServer
     settings.SetSetting("Proxy", "ProxyUsed", "True")
     settings.SetSetting("Proxy", "ProxyAddress", "127.0.0.1")
     settings.SetSetting("Proxy", "ProxyPort", Port.ToString)
-    settings.SetSetting("Notes Library", "NoteLocation", "N")
-    settings.SetSetting("Notes Library", "IncludeAppFolder", "False")
+    Internet.SetupProxy()
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose
     If Not server.HasExited Then server.Kill()
+    Directory.Delete(RunFolder, True)
   End Sub
 End Class
 
@@ -59,7 +63,7 @@ Public Class Ui
     For Each name As String In dataFiles
       File.Delete(Path.Combine(Application.UserAppDataPath, name))
     Next
-    Player = iPodMaker.PlayerMaker.Make(Path.Combine(Path.GetTempPath(), "webtests", Guid.NewGuid().ToString("N")), "Test Player", Nothing, Nothing)
+    Player = iPodMaker.PlayerMaker.Make(Path.Combine(WebServer.RunFolder, Guid.NewGuid().ToString("N")), "Test Player", Nothing, Nothing)
   End Sub
 
   Public Function Host(Of T As BasePlugin)(ByVal plugin As T) As T
