@@ -219,7 +219,7 @@ Public Class TheaterList
         Return dt
     End Function
 
-    Private Sub lvwItems_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lvwItems_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwItems.Resize
         Utilities.ResizeLastListViewColumn(lvwItems)
     End Sub
 End Class

@@ -350,8 +350,8 @@ Public Class MoviesYahoo
                                                 Else
                                                     ' The rating is the text between "Rated" (5
                                                     ' characters) and the comma. For example, "Rated
-                                                    ' PG-13, 1 hr 30 min" gives "PG-13".
-                                                    strRating = strResult.Substring(intPos + 5, intPosNext - intPos - 5).Replace(Chr(13), "").Replace(Chr(10), "").Trim
+                                                    ' PG-13, 1 hr 30 min" gives "PG-13"; "Not Rated, ..." stays "Not Rated".
+                                                    strRating = If(blnNotRated, "Not Rated", strResult.Substring(intPos + 5, intPosNext - intPos - 5).Replace(Chr(13), "").Replace(Chr(10), "").Trim)
                                                 End If
 
                                                 intTemp = strResult.IndexOf("<br>", intPosNext)

@@ -420,7 +420,7 @@ Public Class MoviesYahooUK
                         intPos += 1
                         OnProgressUpdate(textRes.GetString("MSG_SYNC_SHOWTIMES") & vbNewLine & vbNewLine & dr.Item("name").ToString, intPos)
 
-                        dt = GetMovieInfo(Convert.ToString(dr.Item("code")), Convert.ToString(dr.Item("code")))
+                        dt = GetMovieInfo(Convert.ToString(dr.Item("code")), Convert.ToString(dr.Item("zip")))
                         showtimeDS.Merge(dt)
                     End If
                 End If
