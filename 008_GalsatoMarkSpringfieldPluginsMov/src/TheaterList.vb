@@ -110,6 +110,7 @@ Public Class TheaterList
             req_encoder = System.Text.Encoding.UTF8
             req_read = New System.IO.StreamReader(rsp_io, req_encoder)
             s_query = req_read.ReadToEnd
+            response.Close()
 
             ' Only options between this marker and the next closing select tag are read. An
             ' option found past i_end ends the loop.
