@@ -72,6 +72,7 @@ Partial Class Settings
         '
         Me.Controls.Add(Me.grpCountry)
         Me.Name = "Settings"
+        Me.Size = New System.Drawing.Size(408, 160)
         Me.grpCountry.ResumeLayout(False)
         Me.ResumeLayout(False)
 

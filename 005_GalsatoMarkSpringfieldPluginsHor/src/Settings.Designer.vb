@@ -52,6 +52,7 @@ Partial Class Settings
         Me.Controls.Add(Me.nudDays)
         Me.Controls.Add(Me.Label1)
         Me.Name = "Settings"
+        Me.Size = New System.Drawing.Size(328, 64)
         CType(Me.nudDays, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 

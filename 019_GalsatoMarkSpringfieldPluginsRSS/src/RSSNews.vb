@@ -767,7 +767,8 @@ Public Class RSSNews
                 strPath = iPodDrive & "Notes\RSS News"
             End If
 
-            RemoveOldNewsFromDir(strPath, intDays)
+            ' 0 keeps news on the player (the setting reads "0=never automatically delete").
+            If intDays > 0 Then RemoveOldNewsFromDir(strPath, intDays)
         Catch ex As Exception
             LogFile.WriteLog("RSSNews.RemoveOldNews", ex.Message, True, True)
         End Try
@@ -777,9 +778,8 @@ Public Class RSSNews
 
     ''' <summary>
     ''' Recurses through subfolders. A file is deleted when its creation time plus the retention
-    ''' days is before now, e.g. with 5 days a note created 6 days ago goes. A retention of 0
-    ''' deletes every file. Each entry's failure is skipped on its own, and the top folder itself is
-    ''' never removed.
+    ''' days is before now, e.g. with 5 days a note created 6 days ago goes. Each entry's failure is
+    ''' skipped on its own, and the top folder itself is never removed.
     ''' </summary>
     Private Sub RemoveOldNewsFromDir(ByVal Dir As String, ByVal RetentionDays As Integer)
         Dim strEntry As String

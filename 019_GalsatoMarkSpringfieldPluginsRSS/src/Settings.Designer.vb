@@ -46,6 +46,7 @@ Partial Class Settings
         Me.Controls.Add(Me.nudDays)
         Me.Controls.Add(Me.label1)
         Me.Name = "Settings"
+        Me.Size = New System.Drawing.Size(400, 60)
         CType(Me.nudDays, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 

@@ -81,6 +81,19 @@ Public Class RSSNewsTests
   End Sub
 
   <Fact>
+  Public Sub RetentionOfZeroKeepsOldNews()
+    Dim old As String = Path.Combine(ui.Player, "Notes", "RSS News", "Yesterday", "Old story.txt")
+    Directory.CreateDirectory(Path.GetDirectoryName(old))
+    File.WriteAllText(old, "old")
+    File.SetLastWriteTime(old, Date.Now.AddDays(-30))
+    Dim settings As Settings = CType(plugin.GetSettingsControl(), Settings)
+    Ui.Find(Of NumericUpDown)(settings, "nudDays").Value = 0
+    settings.Save()
+    ui.Run(AddressOf plugin.Synchronize)
+    Assert.True(File.Exists(old))
+  End Sub
+
+  <Fact>
   Public Sub UnknownFeedGivesTheCodesMessage()
     Feed(AddressOf plugin.AddButtonClicked, "Gone", "http://news.example.com/rss/gone.xml", False)
     ui.Run(Sub() Feeds().Items(0).Selected = True)
