@@ -141,6 +141,7 @@ namespace iTunesLib
         /// the copy to the library, with the tags of the source track (or of the file).</summary>
         public iTunesConvertOperationStatus ConvertFile2(string filePath)
         {
+            filePath = Library.Native(filePath);
             TrackData source = library.TrackAt(filePath) ?? Tags.Read(filePath);
             string folder = Path.GetDirectoryName(Path.GetFullPath(filePath));
             string stem = Path.GetFileNameWithoutExtension(filePath);
@@ -280,10 +281,16 @@ namespace iTunesLib
             return Tracks.Find(t => t.Id == id);
         }
 
+        /// <summary>The path with this system's separators: callers write Windows paths.</summary>
+        public static string Native(string path)
+        {
+            return Path.GetFullPath(path.Replace('\\', Path.DirectorySeparatorChar));
+        }
+
         public TrackData TrackAt(string location)
         {
-            string full = Path.GetFullPath(location);
-            return Tracks.Find(t => t.Location.Length > 0 && Path.GetFullPath(t.Location) == full);
+            string full = Native(location);
+            return Tracks.Find(t => t.Location.Length > 0 && Native(t.Location) == full);
         }
 
         public TrackData AddTrack(string name, string artist, string album, string genre, string location)
@@ -517,12 +524,13 @@ namespace iTunesLib
         public IITOperationStatus AddFile(string filePath)
         {
             NotSmart();
+            filePath = Library.Native(filePath);
             if (!File.Exists(filePath)) throw new FileNotFoundException("The file to add does not exist.", filePath);
             TrackData track = library.TrackAt(filePath);
             if (track == null)
             {
                 TrackData tags = Tags.Read(filePath);
-                track = library.AddTrack(tags.Name, tags.Artist, tags.Album, tags.Genre, Path.GetFullPath(filePath));
+                track = library.AddTrack(tags.Name, tags.Artist, tags.Album, tags.Genre, filePath);
             }
             data.TrackIds.Add(track.Id);
             library.Save();

@@ -35,7 +35,7 @@ Public Class Dialogs
   End Sub
 
   ''' <summary>The window's message (a message box) or its title.</summary>
-  Private Shared Function Text(ByVal f As Form) As String
+  Friend Shared Function Text(ByVal f As Form) As String
     Dim field As FieldInfo = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
     Return If(field Is Nothing, f.Text, CStr(field.GetValue(f)))
   End Function
@@ -61,6 +61,38 @@ Public Class Dialogs
   Public Shared Function Named(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
     Return Find(Of T)(parent, Function(c) c.Name = name)
   End Function
+
+  Public Sub Dispose() Implements IDisposable.Dispose
+    Ticker.Dispose()
+  End Sub
+End Class
+
+''' <summary>
+''' Closes any window left unanswered for five seconds, so a test fails instead of hanging; the
+''' text of each such window is kept in Closed.
+''' </summary>
+Public Class Watchdog
+  Implements IDisposable
+
+  Private ReadOnly since As New Dictionary(Of Form, Date)
+  Private WithEvents Ticker As New Timer With {.Interval = 500}
+  Public ReadOnly Closed As New List(Of String)
+
+  Public Sub New()
+    Ticker.Start()
+  End Sub
+
+  Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
+    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+      If Not f.Visible OrElse Not f.Modal Then Continue For
+      If Not since.ContainsKey(f) Then since(f) = Date.Now
+      If Date.Now - since(f) > TimeSpan.FromSeconds(5) Then
+        Closed.Add(Dialogs.Text(f))
+        f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+        since.Remove(f)
+      End If
+    Next
+  End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose
     Ticker.Dispose()

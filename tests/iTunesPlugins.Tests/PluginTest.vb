@@ -17,6 +17,7 @@ Public MustInherit Class PluginTest
   Protected ReadOnly Host As New Form
   Protected ReadOnly Drive As String
   Protected ReadOnly Songs As New List(Of Song)
+  Private ReadOnly Unanswered As New Watchdog
 
   Shared Sub New()
     Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "cfg"))
@@ -35,8 +36,10 @@ Public MustInherit Class PluginTest
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose
+    Unanswered.Dispose()
     Host.Dispose()
     Directory.Delete(Drive, True)
+    Assert.Empty(Unanswered.Closed)
   End Sub
 
   ''' <summary>Shows the plugin on the form with the player mounted, as the program adds it.</summary>
@@ -44,6 +47,7 @@ Public MustInherit Class PluginTest
     plugin.iPodDrive = Drive
     plugin.iPodMounted = True
     plugin.Dock = DockStyle.Fill
+    Host.Controls.Clear()
     Host.Controls.Add(plugin)
     Using d As New Dialogs
       Host.Show()
