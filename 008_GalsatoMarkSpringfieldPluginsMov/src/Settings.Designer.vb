@@ -109,6 +109,7 @@ Partial Class Settings
         Me.Controls.Add(Me.nudDays)
         Me.Controls.Add(Me.label2)
         Me.Name = "Settings"
+        Me.Size = New System.Drawing.Size(376, 216)
         CType(Me.nudDays, System.ComponentModel.ISupportInitialize).EndInit()
         Me.grpOrg.ResumeLayout(False)
         Me.ResumeLayout(False)

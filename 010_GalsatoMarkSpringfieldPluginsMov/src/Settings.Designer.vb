@@ -82,6 +82,7 @@ Partial Class Settings
         '
         Me.Controls.Add(Me.grpOrg)
         Me.Name = "Settings"
+        Me.Size = New System.Drawing.Size(400, 176)
         Me.grpOrg.ResumeLayout(False)
         Me.ResumeLayout(False)
 
