@@ -743,7 +743,7 @@ Public Class Note
 
 
   Public Shared Function GetEntireNoteText(ByVal iPodDriveLetter As String, ByVal NotePath As String, ByVal NoteFileName As String, ByVal AsContact As Boolean) As String
-    Const TO_THE_NEXT_LINE As String = "<br><br>"
+    Dim TO_THE_NEXT_LINE As String = Environment.NewLine & Environment.NewLine & "<a href="
     Dim resources As New System.Resources.ResourceManager("Galsato.Mark.Springfield.Libraries.PluginLibrary.AppText", System.Reflection.Assembly.GetExecutingAssembly())
     Dim mySettings As New SettingsDB
     Dim blnAppSubfolder As Boolean

@@ -78,7 +78,6 @@ Partial Class TextLibrary
         'cboCategory
         '
         Me.cboCategory.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cboCategory.ItemHeight = 13
         Me.cboCategory.Location = New System.Drawing.Point(8, 24)
         Me.cboCategory.Name = "cboCategory"
         Me.cboCategory.Size = New System.Drawing.Size(208, 21)

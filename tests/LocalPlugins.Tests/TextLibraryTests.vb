@@ -50,6 +50,12 @@ Public Class TextLibraryTests
     Assert.True(AllAnswered)
     Assert.True(File.Exists(player.Drive & "Notes/Library/Books/Long Story/Page 2.txt"))
     Assert.Equal({"Long Story"}, Notes)
+
+    Find(Of ListView)(plugin, "lvwNotes").Items(0).Selected = True
+    Dim shown As String = Nothing
+    Answer(Fill(Sub(f) shown = Find(Of TextBox)(f, "txtNote").Text, "btnClose"))
+    plugin.EditButtonClicked()
+    Assert.Equal(File.ReadAllText(source), shown)
   End Sub
 
   <Fact>
