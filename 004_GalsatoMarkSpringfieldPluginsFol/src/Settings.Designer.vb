@@ -63,6 +63,7 @@ Partial Class Settings
         Me.Controls.Add(Me.label4)
         Me.Controls.Add(Me.label5)
         Me.Name = "Settings"
+        Me.Size = New System.Drawing.Size(328, 136)
         Me.ResumeLayout(False)
 
     End Sub
