@@ -321,11 +321,14 @@ nextitem:
 				Exit Sub
 			End If
 		Next
+		' Brought to the front as it is added, so the top stack docks in TabIndex order.
 		Dim groupButton As New Button
 		groupButton.Text = newPlugin.Category
 		groupButton.TabIndex = pnlPlugins.Controls.Count
+		groupButton.Dock = DockStyle.Top
 		AddHandler groupButton.Click, AddressOf GroupButton_Click
 		pnlPlugins.Controls.Add(groupButton)
+		groupButton.BringToFront()
 	End Sub
 #End Region
 

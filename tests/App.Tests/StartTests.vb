@@ -11,7 +11,7 @@ Public Class StartTests
 
   <Fact>
   Public Sub StartShowsTheLicenseThenLoadsThePluginsFolderIntoGroups()
-    Dim installed As String() = {InstallPlugin(FolderFilePlugin), InstallPlugin(TextLibraryPlugin)}
+    Dim installed As String() = {InstallPlugin(FolderFilePlugin), InstallPlugin(TextLibraryPlugin), InstallPlugin(RSSNewsPlugin)}
     Dim dialogs As New List(Of Form)
     Try
       Using replies As Timer = Answer(Sub(f)
@@ -23,6 +23,12 @@ Public Class StartTests
         Assert.Contains("My Information", groups)
         Assert.Contains("iPod Information", groups)
         Assert.Equal(groups.Count, groups.Distinct.Count)
+        ' Whichever group is open, the buttons stay in the order their groups were first seen.
+        Dim buttons As List(Of Button) = main.pnlPlugins.Controls.OfType(Of Button).OrderBy(Function(b) b.TabIndex).ToList
+        For Each group As Button In buttons
+          group.PerformClick()
+          Assert.Equal(buttons, buttons.OrderBy(Function(b) b.Top))
+        Next
         Assert.Equal("Folder/File Copy", SelectPlugin(main, "My Information", "Folder/File Copy").Caption)
         Assert.Equal("Text Library", SelectPlugin(main, "iPod Information", "Text Library").Caption)
       End Using
