@@ -293,8 +293,6 @@ Public Class FolderFile
             End If
         Catch ex As Exception
             LogFile.WriteLog("FolderFilePlugin.GetFilesToCopy", ex.Message, True, True)
-        Finally
-            OnProgressStop()
         End Try
 
         Return outputDT
@@ -689,7 +687,7 @@ Public Class FolderFile
             'from the individual items are merged into it
             Dim fcds As New DataSet
 
-            OnProgressStart(textRes.GetString("MSG_SYNCHRONIZING"), textRes.GetString("MSG_SYNC_FILES"), 0, n, 0, True)
+            OnProgressStart(textRes.GetString("MSG_SYNCHRONIZING"), textRes.GetString("MSG_SYNC_FILES"), 0, selCount, 0, True)
 
             For Each dr In ds.Tables(0).Rows
                 If Not ProgressCancelled Then

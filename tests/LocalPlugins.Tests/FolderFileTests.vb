@@ -94,6 +94,19 @@ Public Class FolderFileTests
   End Sub
 
   <Fact>
+  Public Sub SyncKeepsOneProgressWindowOverTheCheckedEntries()
+    AddDocs()
+    Answer(ChooseFolder(player.PcFolder("Pics")))
+    plugin.CustomButton1Clicked()
+    Dim events As New List(Of String)
+    AddHandler plugin.ProgressStart, Sub(title, message, min, max, value, cancel) events.Add("start " & max)
+    AddHandler plugin.ProgressStop, Sub() events.Add("stop")
+    plugin.Synchronize()
+    Assert.Equal({"start 2", "stop"}, events)
+    Assert.True(AllAnswered)
+  End Sub
+
+  <Fact>
   Public Sub RemoveMissingFilesSettingDeletesWhatIsNoLongerOnThePC()
     AddDocs()
     plugin.Synchronize()
