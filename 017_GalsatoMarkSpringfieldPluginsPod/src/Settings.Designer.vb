@@ -127,6 +127,7 @@ Partial Public Class Settings
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.grpiTunes)
         Me.Name = "Settings"
+        Me.Size = New System.Drawing.Size(392, 256)
         Me.grpiTunes.ResumeLayout(False)
         Me.GroupBox1.ResumeLayout(False)
         Me.ResumeLayout(False)
