@@ -5,46 +5,6 @@ Imports Galsato.Mark.Springfield.Libraries.PluginLibrary
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Once per test run: keeps settings and plugin data in a temp folder, starts the web stand-in
-''' (stubs/web/server.py) on a free port of 127.0.0.1 and points the program's Proxy settings at it.
-''' </summary>
-Public Class WebStandIn
-  Implements IDisposable
-
-  Private ReadOnly server As Process
-  Public ReadOnly ConfigHome As String = Path.Combine(Path.GetTempPath(), "movies-tests-" & Guid.NewGuid.ToString("N"))
-
-  Public Sub New()
-    Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", ConfigHome)
-    Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-    Do Until File.Exists(Path.Combine(root, "Krusty.slnx"))
-      root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
-    Loop
-    Dim psi As New ProcessStartInfo("python3", """" & Path.Combine(root, "stubs", "web", "server.py") & """ --port 0")
-    psi.UseShellExecute = False
-    psi.RedirectStandardOutput = True
-    server = Process.Start(psi)
-    Dim port As String = server.StandardOutput.ReadLine().Split(" "c)(1)
-    Dim db As New SettingsDB
-    db.SetSetting("Proxy", "ProxyUsed", "True")
-    db.SetSetting("Proxy", "ProxyAddress", "127.0.0.1")
-    db.SetSetting("Proxy", "ProxyPort", port)
-  End Sub
-
-  Public Sub Dispose() Implements IDisposable.Dispose
-    If Not server.HasExited Then server.Kill()
-    server.WaitForExit()
-    Directory.Delete(ConfigHome, True)
-  End Sub
-
-End Class
-
-<CollectionDefinition("Web")>
-Public Class WebCollection
-  Implements ICollectionFixture(Of WebStandIn)
-End Class
-
-''' <summary>
 ''' One plugin as the program holds it: created, shown in a window, given a player folder (with a
 ''' trailing separator) as the mounted player. Dialogs the plugin opens are answered in turn by the
 ''' steps given to Run; every message box is recorded in Messages and closed.

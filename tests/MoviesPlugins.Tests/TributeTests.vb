@@ -1,7 +1,7 @@
 Imports Galsato.Mark.Springfield.Libraries.PluginLibrary
 Imports Galsato.Mark.Springfield.Plugins.MoviesTributePlugin
 
-<Collection("Web")>
+<Collection("web")>
 Public Class TributeTests
   Inherits PluginTest(Of MoviesTribute)
 

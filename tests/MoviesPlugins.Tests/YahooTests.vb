@@ -1,7 +1,7 @@
 Imports Galsato.Mark.Springfield.Libraries.PluginLibrary
 Imports Galsato.Mark.Springfield.Plugins.MoviesYahooPlugin
 
-<Collection("Web")>
+<Collection("web")>
 Public Class YahooTests
   Inherits PluginTest(Of MoviesYahoo)
 

@@ -1,7 +1,7 @@
 Imports Galsato.Mark.Springfield.Libraries.PluginLibrary
 Imports Galsato.Mark.Springfield.Plugins.MoviesYahooUKPlugin
 
-<Collection("Web")>
+<Collection("web")>
 Public Class YahooUKTests
   Inherits PluginTest(Of MoviesYahooUK)
 
