@@ -103,11 +103,10 @@ namespace Galsato.Mark.Springfield.CustomControls
 							DataGridColumnStyle dgColumn = dgTable.GridColumnStyles[hti.Column];
 							if (dgColumn.GetType() == typeof(System.Windows.Forms.DataGridBoolColumn))
 							{
-								// Selecting the row, then beginning and ending an edit, commits
-								// the toggled checkbox value on this same click.
+								// Selecting the row and setting the cell to the negation of its
+								// value commits the toggled checkbox on this same click.
 								this.Select(hti.Row);
-								dgTable.BeginEdit(dgColumn, hti.Row);
-								dgTable.EndEdit(dgColumn, hti.Row, true);
+								this[hti.Row, hti.Column] = !(bool)this[hti.Row, hti.Column];
 								base.OnMouseDown(e);
 							}
 						}

@@ -46,6 +46,21 @@ Public Class MusicListingTests
   End Sub
 
   <Fact>
+  Public Sub ClickOnASelectBoxTicksAndUnticksTheSong()
+    Dim grid As DataGrid = Find(Of DataGrid)(plugin, "grdSongs")
+    Dim cell As Drawing.Rectangle = grid.GetCellBounds(1, 1)
+    Dim click As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
+    Dim ticked As New List(Of Boolean)
+    For i As Integer = 1 To 2
+      GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {click})
+      GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {click})
+      ticked.Add(CBool(CType(grid.DataSource, DataView)(1)("selected")))
+    Next
+    Assert.Equal({True, False}, ticked)
+    Assert.Empty(Messages)
+  End Sub
+
+  <Fact>
   Public Sub CreateListingWritesEveryFormatWithTheChosenColumns()
     Pick(Find(Of ComboBox)(plugin, "cboPlaylist"), "Favourites")
     Find(Of Button)(plugin, "btnSelectAll").PerformClick()
