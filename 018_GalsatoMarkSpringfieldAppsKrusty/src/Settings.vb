@@ -41,10 +41,11 @@ Public Class Settings
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Try
-            ' Every settings control ever shown stays in the panel, so all opened panels are
-            ' saved; if one Save throws, earlier saves stand and the dialog stays open.
-            For Each ctl As Control In Me.pnlSettings.Controls
-                CType(ctl, PluginSettingsControl).Save()
+            ' Every settings control ever shown stays in the panel, the newest at the front, so
+            ' all opened panels are saved from the back to the front and the copy of a page last
+            ' shown is saved last; if one Save throws, earlier saves stand and the dialog stays open.
+            For i As Integer = Me.pnlSettings.Controls.Count - 1 To 0 Step -1
+                CType(Me.pnlSettings.Controls(i), PluginSettingsControl).Save()
             Next
             Me.DialogResult = DialogResult.OK
             Me.Close()

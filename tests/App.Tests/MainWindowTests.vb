@@ -90,14 +90,17 @@ Public Class MainWindowTests
   End Sub
 
   <Fact>
-  Public Sub PluginSettingsListsThePluginsWithSettingsAndOkSavesTheShownControl()
+  Public Sub PluginSettingsListsThePluginsWithSettingsAndOkSavesThePageLastShown()
+    installed.Add(InstallPlugin(RSSNewsPlugin))
     Dim listed As List(Of String) = Nothing
     handler = Function(f)
                 If Not TypeOf f Is Settings Then Return False
                 Dim dialog As Settings = CType(f, Settings)
                 listed = dialog.lvwPlugins.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToList
-                dialog.lvwPlugins.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Folder/File Copy").Selected = True
-                Find(Of CheckBox)(dialog.pnlSettings).First.Checked = True
+                For Each page As String In {"Folder/File Copy", "RSS News Feeds", "Folder/File Copy"}
+                  dialog.lvwPlugins.Items.Cast(Of ListViewItem).First(Function(i) i.Text = page).Selected = True
+                Next
+                Find(Of CheckBox)(dialog.pnlSettings.Controls(0)).First.Checked = True
                 dialog.btnOK.PerformClick()
                 Return True
               End Function
