@@ -2,7 +2,8 @@
 // Linux. It holds only the types and members the Outlook plugins and 016's OutlookFolderControl
 // call. A profile's stores, folders and items are read from its data file,
 // <local application data>/Outlook/<profile>.xml (see README.md), and read again whenever that
-// file changes. Unset dates are 1/1/4501, as in Outlook.
+// file changes. Unset dates are 1/1/4501, as in Outlook. Creating the application records the
+// profiles in the current user's registry, where Outlook keeps them.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -15,6 +16,7 @@ using System.Text;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
 using System.Xml.Linq;
+using Microsoft.Win32;
 
 namespace Microsoft.Office.Interop.Outlook
 {
@@ -36,6 +38,25 @@ namespace Microsoft.Office.Interop.Outlook
     public class Application
     {
         NameSpace session;
+
+        /// <summary>
+        /// Records the profiles where Outlook keeps them, under the current user's Windows
+        /// Messaging Subsystem\Profiles key: one subkey per profile data file, and DefaultProfile.
+        /// </summary>
+        public Application()
+        {
+            string[] names = Directory.Exists(NameSpace.ProfileFolder)
+                ? Directory.GetFiles(NameSpace.ProfileFolder, "*.xml").Select(Path.GetFileNameWithoutExtension).ToArray()
+                : new string[0];
+            using (RegistryKey key = Registry.CurrentUser.CreateSubKey(@"Software\Microsoft\Windows NT\CurrentVersion\Windows Messaging Subsystem\Profiles"))
+            {
+                foreach (string old in key.GetSubKeyNames().Except(names))
+                    key.DeleteSubKeyTree(old);
+                foreach (string name in names)
+                    key.CreateSubKey(name).Close();
+                key.SetValue("DefaultProfile", NameSpace.DefaultProfile);
+            }
+        }
 
         /// <summary>The one session of this application; "MAPI" is the only type.</summary>
         public NameSpace GetNamespace(string Type)
@@ -73,8 +94,12 @@ namespace Microsoft.Office.Interop.Outlook
                 name = PickProfile();
             if (string.IsNullOrEmpty(name))
                 name = DefaultProfile;
-            string file = Path.Combine(ProfileFolder, name + ".xml");
-            if (name != DefaultProfile && !File.Exists(file))
+            // Profile names match without regard to case, as Outlook's registry keys do (Mono's
+            // registry gives them in lower case).
+            string file = (Directory.Exists(ProfileFolder) ? Directory.GetFiles(ProfileFolder, "*.xml") : new string[0])
+                .FirstOrDefault(f => string.Equals(Path.GetFileNameWithoutExtension(f), name, StringComparison.OrdinalIgnoreCase))
+                ?? Path.Combine(ProfileFolder, name + ".xml");
+            if (!string.Equals(name, DefaultProfile, StringComparison.OrdinalIgnoreCase) && !File.Exists(file))
                 throw new COMException("The profile \"" + name + "\" was not found.");
             dataFile = file;
             loadedLength = -1;
@@ -389,7 +414,8 @@ namespace Microsoft.Office.Interop.Outlook
                     continue;
                 item.EntryID = (string)child.Attribute("id") ?? Id("item", path + "#" + index);
                 item.Subject = (string)child.Attribute("subject") ?? "";
-                item.Body = child.Value;
+                // Outlook gives bodies with CR LF line ends, whatever the data file holds.
+                item.Body = Regex.Replace(child.Value, "\r?\n", "\r\n");
                 item.CreationTime = Date(child, "created");
                 item.LastModificationTime = Date(child, "modified");
                 item.Sensitivity = Enum<OlSensitivity>(child, "sensitivity", OlSensitivity.olNormal);

@@ -143,6 +143,46 @@ Public Class MainWindowTests
   End Sub
 
   <Fact>
+  Public Sub PreferencesListTheOutlookProfilesAndTheOneAlwaysUsedIsTheOneLoggedOnTo()
+    installed.Add(InstallPlugin(OutlookNotePlugin))
+    Dim folder As String = Microsoft.Office.Interop.Outlook.NameSpace.ProfileFolder
+    Directory.CreateDirectory(folder)
+    For Each profile As String In {"Outlook", "Work"}
+      File.WriteAllText(Path.Combine(folder, profile & ".xml"), $"<outlook><store name=""{profile} Folders""><folder name=""Notes"" type=""olNoteItem"" /></store></outlook>")
+    Next
+    Dim listed As List(Of String) = Nothing
+    handler = Function(f)
+                If Not TypeOf f Is Preferences Then Return False
+                Dim dialog As Preferences = CType(f, Preferences)
+                listed = dialog.cboOutlookProfile.Items.Cast(Of String).ToList
+                dialog.radProfileUse.Checked = True
+                dialog.cboOutlookProfile.SelectedItem = "work"
+                dialog.btnOK.PerformClick()
+                Return True
+              End Function
+    Dim stores As Func(Of MainForm, IEnumerable(Of String)) = Function(main) Find(Of TreeView)(SelectPlugin(main, "My Information", "Outlook Notes")).Single.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToList
+    Using main As MainForm = OpenMain()
+      Assert.Equal({"Outlook Folders"}, stores(main))
+      main.mnuPreferences.PerformClick()
+    End Using
+    ' Mono's registry keeps key names in lower case.
+    Assert.Equal({"outlook", "work"}, listed.OrderBy(Function(n) n))
+    Assert.Equal("work", GetSetting("OutlookProfile"))
+    ' Under the test host each assembly has its own product name (in the program they are one),
+    ' so the plugin library reads these settings from its own section.
+    For Each key As String In {"OutlookProfile", "OutlookProfilePrompt"}
+      Call New SettingsDB().SetSetting(ProductOf(GetType(OutlookPlugin)), key, GetSetting(key))
+    Next
+    ' The next start opens a new Outlook session.
+    GetType(OutlookPlugin).GetField("_oNS", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
+    dialogs.Clear()
+    Using main As MainForm = OpenMain()
+      Assert.Equal({"Work Folders"}, stores(main))
+    End Using
+    Assert.DoesNotContain("Choose Profile", dialogs)
+  End Sub
+
+  <Fact>
   Public Sub NextAutoSyncTakesTodaysSlotAWeekLaterOnceItsTimeHasPassed()
     Dim today As String = Date.Today.DayOfWeek.ToString.Substring(0, 3)
     SetSetting("Sync" & today, "True")

@@ -32,7 +32,7 @@ Public Class OutlookPluginTests
       $"<appointment subject=""Standup"" start=""{day.AddDays(1).AddHours(9):s}"" end=""{day.AddDays(1).AddHours(9.25):s}"" recurEveryDays=""1"" recurCount=""2"" />" &
       $"<appointment subject=""Old meeting"" start=""{day.AddDays(-2).AddHours(9):s}"" end=""{day.AddDays(-2).AddHours(10):s}"" /></folder>" &
       "<folder name=""Tasks"" type=""olTaskItem"">" &
-      $"<task subject=""Buy milk"" due=""{day.AddDays(2):s}"" status=""olTaskInProgress"" importance=""olImportanceHigh"" />" &
+      $"<task subject=""Buy milk"" due=""{day.AddDays(2):s}"" status=""olTaskInProgress"" importance=""olImportanceHigh"">Semi-skimmed{vbLf}Two pints</task>" &
       "<task subject=""Done thing"" status=""olTaskComplete"" /></folder>" &
       "<folder name=""Notes"" type=""olNoteItem"">" &
       $"<note subject=""Shopping list"" modified=""{day:s}"">eggs</note></folder>" &
@@ -164,6 +164,7 @@ Public Class OutlookPluginTests
     Dim ics As String = File.ReadAllText(Directory.GetFiles(Drive & "Calendars", "Tasks_*.ics").Single)
     Assert.Contains("SUMMARY:Buy milk", ics)
     Assert.Contains("PRIORITY:1", ics)
+    Assert.Contains("DESCRIPTION:Semi-skimmed\nTwo pints" & vbCrLf, ics)
     Assert.DoesNotContain("Done thing", ics)
   End Sub
 
