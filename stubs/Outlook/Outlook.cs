@@ -45,9 +45,7 @@ namespace Microsoft.Office.Interop.Outlook
         /// </summary>
         public Application()
         {
-            string[] names = Directory.Exists(NameSpace.ProfileFolder)
-                ? Directory.GetFiles(NameSpace.ProfileFolder, "*.xml").Select(Path.GetFileNameWithoutExtension).ToArray()
-                : new string[0];
+            string[] names = NameSpace.ProfileNames();
             using (RegistryKey key = Registry.CurrentUser.CreateSubKey(@"Software\Microsoft\Windows NT\CurrentVersion\Windows Messaging Subsystem\Profiles"))
             {
                 foreach (string old in key.GetSubKeyNames().Except(names))
@@ -96,20 +94,25 @@ namespace Microsoft.Office.Interop.Outlook
                 name = DefaultProfile;
             // Profile names match without regard to case, as Outlook's registry keys do (Mono's
             // registry gives them in lower case).
-            string file = (Directory.Exists(ProfileFolder) ? Directory.GetFiles(ProfileFolder, "*.xml") : new string[0])
-                .FirstOrDefault(f => string.Equals(Path.GetFileNameWithoutExtension(f), name, StringComparison.OrdinalIgnoreCase))
-                ?? Path.Combine(ProfileFolder, name + ".xml");
+            string match = ProfileNames().FirstOrDefault(n => string.Equals(n, name, StringComparison.OrdinalIgnoreCase));
+            string file = Path.Combine(ProfileFolder, (match ?? name) + ".xml");
             if (!string.Equals(name, DefaultProfile, StringComparison.OrdinalIgnoreCase) && !File.Exists(file))
                 throw new COMException("The profile \"" + name + "\" was not found.");
             dataFile = file;
             loadedLength = -1;
         }
 
-        static string PickProfile()
+        /// <summary>The profiles: the names of the data files in ProfileFolder, sorted.</summary>
+        internal static string[] ProfileNames()
         {
-            string[] names = Directory.Exists(ProfileFolder)
+            return Directory.Exists(ProfileFolder)
                 ? Directory.GetFiles(ProfileFolder, "*.xml").Select(Path.GetFileNameWithoutExtension).OrderBy(n => n).ToArray()
                 : new string[0];
+        }
+
+        static string PickProfile()
+        {
+            string[] names = ProfileNames();
             if (names.Length < 2)
                 return names.FirstOrDefault();
             using (var form = new Form { Text = "Choose Profile", FormBorderStyle = FormBorderStyle.FixedDialog, ClientSize = new System.Drawing.Size(260, 70), StartPosition = FormStartPosition.CenterScreen, MinimizeBox = false, MaximizeBox = false })
