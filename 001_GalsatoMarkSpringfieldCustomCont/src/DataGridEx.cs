@@ -39,6 +39,21 @@ namespace Galsato.Mark.Springfield.CustomControls
 			get {return resizeLastColumn;}
 			set {resizeLastColumn = value;}
 		}
+
+		/// <summary>
+		/// Mono's grid keeps the row numbers highlighted in the old list when a new list is bound,
+		/// and fails on those past the new list's end, so a new list starts with none highlighted.
+		/// </summary>
+		public new object DataSource
+		{
+			get {return base.DataSource;}
+			set
+			{
+				if (value != base.DataSource)
+					ResetSelection();
+				base.DataSource = value;
+			}
+		}
 		#endregion
 		#region methods
 		public DataGridEx() {InitializeComponent();}
@@ -103,11 +118,14 @@ namespace Galsato.Mark.Springfield.CustomControls
 							DataGridColumnStyle dgColumn = dgTable.GridColumnStyles[hti.Column];
 							if (dgColumn.GetType() == typeof(System.Windows.Forms.DataGridBoolColumn))
 							{
-								// Selecting the row and setting the cell to the negation of its
-								// value commits the toggled checkbox on this same click.
+								// The negation of the cell's value is read before the grid's own handler,
+								// whose first edit of the first row writes a stale value back on Mono; its
+								// edit is aborted and the negation set, so the box toggles on this click.
 								this.Select(hti.Row);
-								this[hti.Row, hti.Column] = !(bool)this[hti.Row, hti.Column];
+								bool ticked = !(bool)this[hti.Row, hti.Column];
 								base.OnMouseDown(e);
+								EndEdit(dgColumn, hti.Row, true);
+								this[hti.Row, hti.Column] = ticked;
 							}
 						}
 

@@ -48,15 +48,21 @@ Public Class MusicListingTests
   <Fact>
   Public Sub ClickOnASelectBoxTicksAndUnticksTheSong()
     Dim grid As DataGrid = Find(Of DataGrid)(plugin, "grdSongs")
-    Dim cell As Drawing.Rectangle = grid.GetCellBounds(1, 1)
-    Dim click As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
-    Dim ticked As New List(Of Boolean)
-    For i As Integer = 1 To 2
-      GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {click})
-      GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {click})
-      ticked.Add(CBool(CType(grid.DataSource, DataView)(1)("selected")))
-    Next
-    Assert.Equal({True, False}, ticked)
+    Dim click As Func(Of Integer, Integer, Boolean) =
+      Function(row, column)
+        Dim cell As Drawing.Rectangle = grid.GetCellBounds(row, column)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
+        For Each handler As String In {"OnMouseDown", "OnMouseUp"}
+          GetType(Control).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {e})
+        Next
+        Return CBool(CType(grid.DataSource, DataView)(row)("selected"))
+      End Function
+    ' The first click on the first song's box of a browser just shown ticks it.
+    Assert.Equal({True, False, True}, {click(0, 1), click(0, 1), click(1, 1)})
+    ' A lower song highlighted, then a filter that leaves fewer songs.
+    click(2, 2)
+    Pick(Find(Of ListBox)(plugin, "lstGenre"), "Jazz")
+    Assert.True(click(0, 1))
     Assert.Empty(Messages)
   End Sub
 
