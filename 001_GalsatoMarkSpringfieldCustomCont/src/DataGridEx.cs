@@ -110,7 +110,7 @@ namespace Galsato.Mark.Springfield.CustomControls
 					{
 						// handle boolean columns
 						// NOTE: this could cause an error with dataviews/datasets using bool data/fields
-						if ( hti.Column > -1 )
+						if ( hti.Column > -1 && this.TableStyles.Count > 0 )
 						{
 							// Only the first table style is consulted, so column styles on any
 							// other style never trigger the one-click checkbox toggle.
@@ -135,16 +135,15 @@ namespace Galsato.Mark.Springfield.CustomControls
                         // so apparantly this is a bug in .net
                         if (!allowMultiSelect || Control.ModifierKeys != Keys.Control )
                         {
-                            // The row count comes from the data source itself, so only a DataView
-                            // or a DataTable is handled; any other source throws, and the message
-                            // box below shows the error.
+                            // The row count comes from a DataView directly, or otherwise from the
+                            // binding for the data source and its data member.
                             int rows;
 
                             // can't cast a dataview to a datatable, fun stuff
                             if ( this.DataSource.GetType().FullName == "System.Data.DataView")
                                 rows = ((DataView)this.DataSource).Count;
                             else
-                                rows = ((DataTable)this.DataSource).Rows.Count;
+                                rows = this.BindingContext[this.DataSource, this.DataMember].Count;
 
                             // Rows are deselected one at a time because a single unselect-all call
                             // throws when the source is an IBindingList with AllowNew set.
@@ -167,9 +166,9 @@ namespace Galsato.Mark.Springfield.CustomControls
                             // in either direction
                             if ( hti.Row > oldSelectedRow)
                             {
-                                // Starting from -1 when no row was clicked before, this first
-                                // selects row -1, then rows 0 to the clicked row.
-                                for (int x= oldSelectedRow; x<=hti.Row; x++)
+                                // When no row was clicked before the anchor is -1, so the
+                                // range then starts at row 0 and runs to the clicked row.
+                                for (int x= Math.Max(oldSelectedRow, 0); x<=hti.Row; x++)
                                     Select(x);
                             }
                             else

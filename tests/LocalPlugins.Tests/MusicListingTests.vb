@@ -67,6 +67,24 @@ Public Class MusicListingTests
   End Sub
 
   <Fact>
+  Public Sub ShiftClickBeforeAnyOtherClickHighlightsFromTheFirstSong()
+    Dim grid As DataGrid = Find(Of DataGrid)(plugin, "grdSongs")
+    Dim cell As Drawing.Rectangle = grid.GetCellBounds(1, 2)
+    ' Control.ModifierKeys reads the key states that Mono's X11 keyboard keeps.
+    Dim keyboard As Object = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("Keyboard", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+    Dim keyStates() As Byte = CType(keyboard.GetType.GetField("key_state_table", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(keyboard), Byte())
+    keyStates(Keys.ShiftKey) = &H80
+    Try
+      GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)})
+    Finally
+      keyStates(Keys.ShiftKey) = 0
+    End Try
+    Find(Of Button)(plugin, "btnSelectHighlighted").PerformClick()
+    Assert.Equal({True, True, False}, CType(grid.DataSource, DataView).Cast(Of DataRowView).Select(Function(r) CBool(r("selected"))))
+    Assert.True(AllAnswered)
+  End Sub
+
+  <Fact>
   Public Sub CreateListingWritesEveryFormatWithTheChosenColumns()
     Pick(Find(Of ComboBox)(plugin, "cboPlaylist"), "Favourites")
     Find(Of Button)(plugin, "btnSelectAll").PerformClick()
