@@ -30,6 +30,17 @@ Public Class MusicListingTests
                 End Sub, "btnOK")
   End Function
 
+  ''' <summary>Clicks the song browser's cell at its centre and returns whether that song is ticked.</summary>
+  Private Function ClickCell(ByVal row As Integer, ByVal column As Integer) As Boolean
+    Dim grid As DataGrid = Find(Of DataGrid)(plugin, "grdSongs")
+    Dim cell As Drawing.Rectangle = grid.GetCellBounds(row, column)
+    Dim e As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
+    For Each handler As String In {"OnMouseDown", "OnMouseUp"}
+      GetType(Control).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {e})
+    Next
+    Return CBool(CType(grid.DataSource, DataView)(row)("selected"))
+  End Function
+
   <Fact>
   Public Sub BrowsingFiltersByPlaylistGenreArtistAndAlbum()
     Assert.Equal({"Grid Lines", "Morning Tide", "Paper Boats"}, Shown)
@@ -47,40 +58,28 @@ Public Class MusicListingTests
 
   <Fact>
   Public Sub ClickOnASelectBoxTicksAndUnticksTheSong()
-    Dim grid As DataGrid = Find(Of DataGrid)(plugin, "grdSongs")
-    Dim click As Func(Of Integer, Integer, Boolean) =
-      Function(row, column)
-        Dim cell As Drawing.Rectangle = grid.GetCellBounds(row, column)
-        Dim e As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
-        For Each handler As String In {"OnMouseDown", "OnMouseUp"}
-          GetType(Control).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {e})
-        Next
-        Return CBool(CType(grid.DataSource, DataView)(row)("selected"))
-      End Function
     ' The first click on the first song's box of a browser just shown ticks it.
-    Assert.Equal({True, False, True}, {click(0, 1), click(0, 1), click(1, 1)})
+    Assert.Equal({True, False, True}, {ClickCell(0, 1), ClickCell(0, 1), ClickCell(1, 1)})
     ' A lower song highlighted, then a filter that leaves fewer songs.
-    click(2, 2)
+    ClickCell(2, 2)
     Pick(Find(Of ListBox)(plugin, "lstGenre"), "Jazz")
-    Assert.True(click(0, 1))
+    Assert.True(ClickCell(0, 1))
     Assert.Empty(Messages)
   End Sub
 
   <Fact>
   Public Sub ShiftClickBeforeAnyOtherClickHighlightsFromTheFirstSong()
-    Dim grid As DataGrid = Find(Of DataGrid)(plugin, "grdSongs")
-    Dim cell As Drawing.Rectangle = grid.GetCellBounds(1, 2)
     ' Control.ModifierKeys reads the key states that Mono's X11 keyboard keeps.
     Dim keyboard As Object = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("Keyboard", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
     Dim keyStates() As Byte = CType(keyboard.GetType.GetField("key_state_table", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(keyboard), Byte())
     keyStates(Keys.ShiftKey) = &H80
     Try
-      GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)})
+      ClickCell(1, 2)
     Finally
       keyStates(Keys.ShiftKey) = 0
     End Try
     Find(Of Button)(plugin, "btnSelectHighlighted").PerformClick()
-    Assert.Equal({True, True, False}, CType(grid.DataSource, DataView).Cast(Of DataRowView).Select(Function(r) CBool(r("selected"))))
+    Assert.Equal({True, True, False}, CType(Find(Of DataGrid)(plugin, "grdSongs").DataSource, DataView).Cast(Of DataRowView).Select(Function(r) CBool(r("selected"))))
     Assert.True(AllAnswered)
   End Sub
 
