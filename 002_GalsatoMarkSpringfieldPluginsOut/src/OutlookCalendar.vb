@@ -307,7 +307,7 @@ Public Class OutlookCalendar
                                                             If Not oAnApp.Location Is Nothing AndAlso oAnApp.Location.Length > 0 Then
                                                                 sb.Append("LOCATION:" & oAnApp.Location & vbCrLf)
                                                             End If
-                                                            sb.Append("UID:" & oAnApp.EntryID & vbCrLf)
+                                                            sb.Append("UID:" & oAnApp.EntryID & If(oAnApp.IsRecurring, "-" & Utilities.ConvertToiCalDateTime(oAnApp.Start), "") & vbCrLf)
                                                             ' iCalendar CLASS has only PUBLIC, PRIVATE and
                                                             ' CONFIDENTIAL, so Personal and Private both map to
                                                             ' PRIVATE.
@@ -422,8 +422,11 @@ Public Class OutlookCalendar
                                                                 sFileName = sDestinationDir & "\" & oAnApp.EntryID.GetHashCode.ToString & ".ics"
                                                                 sFileName = Utilities.MakeUniqueFileName(sFileName)
                                                                 swFile = New StreamWriter(sFileName, False, System.Text.Encoding.UTF8)
-                                                                swFile.WriteLine(sb.ToString)
-                                                                swFile.Close()
+                                                                Try
+                                                                    swFile.WriteLine(sb.ToString)
+                                                                Finally
+                                                                    swFile.Close()
+                                                                End Try
                                                             Else
                                                                 sAppData = sb.ToString()
                                                                 If Not bFirstEntry Then
@@ -486,9 +489,12 @@ Public Class OutlookCalendar
                         'write combined calendar data to file
                         Dim swiFile As StreamWriter
                         swiFile = New StreamWriter(sFileName, False, System.Text.Encoding.UTF8)
-                        swiFile.WriteLine(sCalendarData.ToString)
-                        swiFile.WriteLine("END:VCALENDAR")
-                        swiFile.Close()
+                        Try
+                            swiFile.WriteLine(sCalendarData.ToString)
+                            swiFile.WriteLine("END:VCALENDAR")
+                        Finally
+                            swiFile.Close()
+                        End Try
                         If File.Exists(sTempPath) Then
                             File.Delete(sTempPath)
                         End If
@@ -503,7 +509,6 @@ Public Class OutlookCalendar
 
                 End If
                 'End of if it has any rows
-                ClickYesStop(lCookie)
             End If
 
         Catch ex
@@ -511,6 +516,8 @@ Public Class OutlookCalendar
             End If
 
             MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Finally
+            If Not lCookie Is Nothing Then ClickYesStop(lCookie)
         End Try
 
         Return iNumber

@@ -330,6 +330,7 @@ namespace Microsoft.Office.Interop.Outlook
         public DateTime End { get; set; }
         public bool ReminderSet { get; set; }
         public int ReminderMinutesBeforeStart { get; set; }
+        public bool IsRecurring { get { return RecurCount > 1; } }
 
         /// <summary>This appointment alone, or each occurrence of a recurring one.</summary>
         internal IEnumerable<object> Occurrences()

@@ -111,6 +111,8 @@ Public Class OutlookPluginTests
     plugin.Synchronize()
     Dim ics As String = File.ReadAllText(Directory.GetFiles(Drive & "Calendars", "Calendar_*.ics").Single)
     Assert.Equal(3, ics.Split({"BEGIN:VEVENT"}, StringSplitOptions.None).Length - 1)
+    ' Each of the two Standup occurrences has a UID of its own, so calendars show both.
+    Assert.Equal(3, ics.Split({vbCrLf}, StringSplitOptions.None).Where(Function(l) l.StartsWith("UID:")).Distinct.Count)
     Assert.Contains("SUMMARY:Dentist (High St)", ics)
     Assert.Contains("TRIGGER:-PT15M", ics)
     Assert.EndsWith("END:VCALENDAR", ics.Trim)
