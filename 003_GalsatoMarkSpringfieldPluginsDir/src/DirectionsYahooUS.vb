@@ -158,7 +158,7 @@ Partial Public Class DirectionsYahooUS
 			If drows.Length > 0 Then
 				' ask for confirmation before deleting
 				If MessageBox.Show(String.Format(textRes.GetString("MSG_CONFIRM_REMOVE"), drows(0)("description").ToString()), Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-					drows(0).Delete()
+					ds.Tables(0).Rows.Remove(drows(0))
 					Save()
 					RefreshData()
 				End If
