@@ -100,5 +100,6 @@ Public Class Edit
         If objAdvanced.ShowDialog = Windows.Forms.DialogResult.OK Then
             DestinationFolder = objAdvanced.DestinationFolder
         End If
+        objAdvanced.Dispose()
     End Sub
 End Class
