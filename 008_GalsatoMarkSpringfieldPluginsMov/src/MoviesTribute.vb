@@ -181,6 +181,7 @@ Partial Public Class MoviesTribute
       If rows.Length > 0 Then
         If MessageBox.Show(String.Format(textRes.GetString("MSG_CONFIRM_REMOVE"), rows(0)("name").ToString), Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
           rows(0).Delete()
+          ds.Tables(0).AcceptChanges()
           Save()
           RefreshData()
         End If
@@ -320,7 +321,7 @@ Partial Public Class MoviesTribute
       End If
       For counter = 0 To Days - 1
         NewDate = StartDate.Date.AddDays(counter)
-        TheaterListUrl = "http://tribute.ca/showtimes/fullSearchAction.asp?caseTypes=" & caseTypes & "&province=" & TheaterProvince.ToString & "&city=" & city & "&theatre=" & HttpUtility.UrlEncode(TheaterName.Replace("'", "''")) & "&movies=NA&dates=" & NewDate.ToString("MM/dd/yyyy")
+        TheaterListUrl = "http://tribute.ca/showtimes/fullSearchAction.asp?caseTypes=" & caseTypes & "&province=" & TheaterProvince.ToString & "&city=" & city & "&theatre=" & HttpUtility.UrlEncode(TheaterName.Replace("'", "''")) & "&movies=NA&dates=" & NewDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
         html = inet.WebDownloadToString(TheaterListUrl)
         ' A download that comes back starting with "ERROR:" is logged and that day is skipped. The
         ' other days are still fetched.
