@@ -69,7 +69,7 @@ Public Class TheaterList
             ' build the POST data
             Dim post As String
             post = "dateFlag=1"
-            post &= "&DateSelected=" & DateTime.Today.ToString("MM/dd/yyyy")
+            post &= "&DateSelected=" & DateTime.Today.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
             post &= "&provinceFlag=1"
             post &= "&ProvinceSelected=" & province
             ' An empty city sends flag 0 and a placeholder of 0 instead of a name.
@@ -84,7 +84,7 @@ Public Class TheaterList
             post &= "&TheatreSelected=0"
             post &= "&moviesFlag=0"
             post &= "&MoviesSelected="
-            post &= "&Dates=" & DateTime.Today.ToString("MM/dd/yyyy")
+            post &= "&Dates=" & DateTime.Today.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
             post &= "&Province=" & province
             post &= "&City=" & city
 
@@ -163,6 +163,9 @@ Public Class TheaterList
                 End If
             Loop Until i_start = -1
         Catch ex As Exception
+            If TypeOf ex Is WebException AndAlso CType(ex, WebException).Response IsNot Nothing Then
+                CType(ex, WebException).Response.Close()
+            End If
             ' A 500 status from the server is shown to the user as no theaters found. Any
             ' other error is only logged.
             If ex.Message.IndexOf("(500)") > -1 Then
