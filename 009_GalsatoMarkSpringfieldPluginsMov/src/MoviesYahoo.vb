@@ -195,8 +195,10 @@ Public Class MoviesYahoo
                 Next
 
             End If
+            dlgList.Dispose()
 
         End If
+        dlgSearch.Dispose()
 
     End Sub
 
@@ -213,6 +215,7 @@ Public Class MoviesYahoo
             If drValues.Length > 0 Then
                 If MessageBox.Show(String.Format(textRes.GetString("MSG_CONFIRM_REMOVE"), drValues(0).Item("name").ToString), Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                     drValues(0).Delete()
+                    ds.Tables(0).AcceptChanges()
                     Save()
 
                     RefreshData()
@@ -346,7 +349,7 @@ Public Class MoviesYahoo
 
                                                 If intPosNext = -1 OrElse intPosNext > intRatingNext Then
                                                     intPosNext = strResult.IndexOf("<br>", intPos)
-                                                    If blnNotRated Then strRating = "Not Rated"
+                                                    strRating = If(blnNotRated, "Not Rated", strResult.Substring(intPos + 5, intPosNext - intPos - 5).Replace(Chr(13), "").Replace(Chr(10), "").Trim)
                                                 Else
                                                     ' The rating is the text between "Rated" (5
                                                     ' characters) and the comma. For example, "Rated
