@@ -85,6 +85,8 @@ Public Class MusicListing
 	''' <remarks></remarks>
 	Public Overrides Sub iPodChanged()
 
+		sbcBrowser.iPodDrive = iPodDrive
+		sbcBrowser.iPodMounted = iPodMounted
 		'Check that the control is on a form
 		If Me.FindForm IsNot Nothing Then sbcBrowser.iPodChanged()
 

@@ -84,6 +84,14 @@ Public Class MusicListingTests
   End Sub
 
   <Fact>
+  Public Sub PlayerUnmountedAfterTheBrowserIsShownEmptiesIt()
+    plugin.iPodMounted = False
+    plugin.iPodChanged()
+    Assert.Null(Find(Of DataGrid)(plugin, "grdSongs").DataSource)
+    Assert.False(Find(Of Button)(plugin, "btnSelectAll").Enabled)
+  End Sub
+
+  <Fact>
   Public Sub CreateListingWritesEveryFormatWithTheChosenColumns()
     Pick(Find(Of ComboBox)(plugin, "cboPlaylist"), "Favourites")
     Find(Of Button)(plugin, "btnSelectAll").PerformClick()
