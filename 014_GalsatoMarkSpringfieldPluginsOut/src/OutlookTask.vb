@@ -133,7 +133,7 @@ Public Class OutlookTask
                     strTasksSingleFile = strTasksFolder & "\Tasks_" & Application.ProductName & ".ics"
 
                     'If we are not previewing then delete all the data in the current location
-                    If Preview = False Then RemoveAllData()
+                    If Preview = False AndAlso CountOnly = False Then RemoveAllData()
 
                     Try
                         For Each CurrentRow In dtFolders.Rows
@@ -336,20 +336,24 @@ Public Class OutlookTask
                                                                         Directory.CreateDirectory(strPath)
                                                                     End If
                                                                     ' The file name is derived from the EntryID hash.
-                                                                    ' Because the writer opens with append set to False,
-                                                                    ' a file with the same name is overwritten.
+                                                                    ' A numbered suffix is added when a file with the
+                                                                    ' same name already exists.
                                                                     strFileName = strPath & "\" & MyTaskItem.EntryID.GetHashCode.ToString & ".ics"
+                                                                    strFileName = Utilities.MakeUniqueFileName(strFileName)
 
                                                                     'Code for single file
                                                                     sw = New IO.StreamWriter(strFileName, False, Encoding.UTF8)
-                                                                    sw.WriteLine("BEGIN:VCALENDAR")
-                                                                    sw.WriteLine("X-WR-CALNAME;VALUE=TEXT:Calendar")
-                                                                    sw.WriteLine("METHOD:PUBLISH")
-                                                                    sw.WriteLine("PRODID://" & Application.CompanyName & " //" & Application.ProductName & " 1.0//EN")
-                                                                    sw.WriteLine("VERSION:2.0")
-                                                                    sw.Write(sbAllTasks.ToString)
-                                                                    sw.WriteLine("END:VCALENDAR")
-                                                                    sw.Close()
+                                                                    Try
+                                                                        sw.WriteLine("BEGIN:VCALENDAR")
+                                                                        sw.WriteLine("X-WR-CALNAME;VALUE=TEXT:Calendar")
+                                                                        sw.WriteLine("METHOD:PUBLISH")
+                                                                        sw.WriteLine("PRODID://" & Application.CompanyName & " //" & Application.ProductName & " 1.0//EN")
+                                                                        sw.WriteLine("VERSION:2.0")
+                                                                        sw.Write(sbAllTasks.ToString)
+                                                                        sw.WriteLine("END:VCALENDAR")
+                                                                    Finally
+                                                                        sw.Close()
+                                                                    End Try
                                                                 Else
                                                                     sbEachTask.Append(sbAllTasks.ToString)
                                                                 End If
@@ -409,20 +413,22 @@ Public Class OutlookTask
                                 If Not Directory.Exists(strTasksFolder) Then Directory.CreateDirectory(strTasksFolder)
                                 Dim swCombined As New StreamWriter(strTasksSingleFile, False, Encoding.UTF8)
 
-                                swCombined.WriteLine("BEGIN:VCALENDAR")
-                                swCombined.WriteLine("X-WR-CALNAME;VALUE=TEXT:Calendar")
-                                swCombined.WriteLine("METHOD:PUBLISH")
-                                swCombined.WriteLine("PRODID://" & Application.CompanyName & " //" & Application.ProductName & " 1.0//EN")
-                                swCombined.WriteLine("VERSION:2.0")
-                                swCombined.WriteLine(sbEachTask.ToString)
-                                swCombined.WriteLine("END:VCALENDAR")
-                                swCombined.Close()
+                                Try
+                                    swCombined.WriteLine("BEGIN:VCALENDAR")
+                                    swCombined.WriteLine("X-WR-CALNAME;VALUE=TEXT:Calendar")
+                                    swCombined.WriteLine("METHOD:PUBLISH")
+                                    swCombined.WriteLine("PRODID://" & Application.CompanyName & " //" & Application.ProductName & " 1.0//EN")
+                                    swCombined.WriteLine("VERSION:2.0")
+                                    swCombined.WriteLine(sbEachTask.ToString)
+                                    swCombined.WriteLine("END:VCALENDAR")
+                                Finally
+                                    swCombined.Close()
+                                End Try
                             End If
                         End If
                     End If
                 End If
 
-                Me.ClickYesStop(ProgressID)
             End If
         Catch ex As Exception
             If ex.InnerException IsNot Nothing Then
@@ -430,6 +436,8 @@ Public Class OutlookTask
             End If
 
             MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Finally
+            Me.ClickYesStop(ProgressID)
         End Try
 
         Return iCount
