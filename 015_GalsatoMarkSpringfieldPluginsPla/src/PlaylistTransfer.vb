@@ -122,6 +122,7 @@ Public Class PlaylistTransfer
                 ' from its rules rather than from added tracks.
                 If iTUserPlaylist.Smart = True Then Continue For
                 Dim songTable As DataTable = GetPlaylistSongs(iPodPlaylistIndex)
+                If songTable Is Nothing Then Continue For
                 For Each dr As DataRow In songTable.Rows
                     Dim iPodSongName As String = dr("title").ToString
                     Dim iPodAlbumName As String = dr("album").ToString
