@@ -187,7 +187,7 @@ Public Class Internet
           LocalStream.Write(Buffer, 0, BytesRead)
 
           'Fire off an event to let the consumer of this class know how many bytes we have so far
-          TotalBytesRead += 1024
+          TotalBytesRead += BytesRead
           ' No event is raised once the running count reaches FileSize. None is raised at all
           ' when the server sends no Content-Length, because ContentLength is then -1.
           If TotalBytesRead < FileSize Then
@@ -208,6 +208,10 @@ Public Class Internet
       ' Any failure, whether in the request, the directory or the write, ends here. The method
       ' then returns Nothing and the caller sees no exception.
       LogFile.WriteLog("PluginLibrary.Internet.WebDownloadToFile", ex.Message, True, True)
+    Finally
+      If Not LocalStream Is Nothing Then LocalStream.Close()
+      If Not RemoteStream Is Nothing Then RemoteStream.Close()
+      If Not WebResponse Is Nothing Then WebResponse.Close()
     End Try
 
     ' Returns "OK" only when the read loop ended without cancellation, and Nothing otherwise.
@@ -306,12 +310,12 @@ Public Class Internet
   ''' general protection faults. If you're using this routine, make sure you call in from only one thread at a time;
   ''' if more than one web call is made simultaneously to this function, I can't guarantee proper operation.</remarks>
   Private Sub DownloadResponse(ByVal ar As IAsyncResult)
+    Dim reader As System.IO.StreamReader = Nothing
+    Dim response As System.Net.WebResponse = Nothing
+    Dim stream As IO.Stream = Nothing
     Try
       Dim webData As String
-      Dim reader As System.IO.StreamReader
       Dim request As System.Net.WebRequest
-      Dim response As System.Net.WebResponse
-      Dim stream As IO.Stream
 
       'When we get the main thread back, get the request object
       request = CType(ar.AsyncState, System.Net.WebRequest)
@@ -338,6 +342,9 @@ Public Class Internet
       ' Set in Finally so the waiting loop also ends on failure. The caller then gets the empty
       ' string that was set at the start.
       downloadComplete = True
+      If Not reader Is Nothing Then reader.Close()
+      If Not stream Is Nothing Then stream.Close()
+      If Not response Is Nothing Then response.Close()
     End Try
 
   End Sub
