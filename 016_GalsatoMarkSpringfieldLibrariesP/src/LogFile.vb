@@ -54,7 +54,7 @@ Public Class LogFile
             msgText.Append("Message:   " & LogText & vbCrLf)
             If DisplayMessageBox = True Then
                 If IsError = True Then
-                    MessageBox.Show(msgText.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+                    MessageBox.Show(msgText.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                 Else
                     MessageBox.Show(msgText.ToString, "Message", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
