@@ -157,13 +157,15 @@ Partial Public Class OPMLBrowser
                         indx2 = Response.IndexOf("""", indx + 5)
                         If indx2 > -1 Then
                             indx3 = Response.IndexOf("&", indx)
-                            If indx3 > -1 AndAlso indx3 < indx2 Then
+                            Do While indx3 > -1 AndAlso indx3 < indx2
                                 indx4 = Response.IndexOf(";", indx3)
                                 If indx4 = -1 OrElse indx4 > indx2 Then
                                     'improper ampersend found within href bracket
                                     Response = Response.Substring(0, indx3) & "&amp;" & Response.Substring(indx3 + 1)
+                                    indx2 += 4
                                 End If
-                            End If
+                                indx3 = Response.IndexOf("&", indx3 + 1)
+                            Loop
                         End If
                     End If
                 Loop While indx > -1
@@ -175,13 +177,15 @@ Partial Public Class OPMLBrowser
                         indx2 = Response.IndexOf("""", indx + 8)
                         If indx2 > -1 Then
                             indx3 = Response.IndexOf("&", indx)
-                            If indx3 > -1 AndAlso indx3 < indx2 Then
+                            Do While indx3 > -1 AndAlso indx3 < indx2
                                 indx4 = Response.IndexOf(";", indx3)
                                 If indx4 = -1 OrElse indx4 > indx2 Then
                                     'improper ampersend found within text bracket
                                     Response = Response.Substring(0, indx3) & "&amp;" & Response.Substring(indx3 + 1)
+                                    indx2 += 4
                                 End If
-                            End If
+                                indx3 = Response.IndexOf("&", indx3 + 1)
+                            Loop
                         End If
                     End If
                 Loop While indx > -1
@@ -216,7 +220,9 @@ Partial Public Class OPMLBrowser
                     ' and Load closes the dialog.
                     If StartPath.Length > 0 Then
                         For Each Path As String In StartPath.Split(New Char() {"\"c})
-                            Do While objX.Read
+                            Dim skipped As Boolean = False
+                            Do While skipped OrElse objX.Read
+                                skipped = False
                                 If objX.NodeType = XmlNodeType.Element Then
                                     If objX.Name = "outline" Then
                                         Dim ntext As String = objX.GetAttribute("text")
@@ -224,6 +230,7 @@ Partial Public Class OPMLBrowser
                                             Exit Do
                                         End If
                                         objX.Skip()
+                                        skipped = True
                                     End If
                                 End If
                             Loop
