@@ -71,6 +71,7 @@ Partial Public Class OutlookFolderControl
     <System.ComponentModel.BrowsableAttribute(False)> Public ReadOnly Property CheckedFolderTable() As DataTable
         Get
             ' Nothing to return until RefreshFolders has loaded the dataset.
+            If checkedFolderDataSet Is Nothing Then Return Nothing
             Return checkedFolderDataSet.Tables(0)
         End Get
     End Property
@@ -290,8 +291,8 @@ Partial Public Class OutlookFolderControl
                     End If
                 End If
             Next
-        Catch
-
+        Catch ex As Exception
+            LogFile.WriteLog("OutlookFolderControl.trvFolders_BeforeExpand", ex.Message, True, True)
         Finally
             ' This must always be reset, or every later check would be ignored.
             expanding = False
