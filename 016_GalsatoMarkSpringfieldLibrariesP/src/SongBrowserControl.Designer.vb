@@ -185,7 +185,7 @@ Partial Class SongBrowserControl
         '
         Me.lstArtist.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.lstArtist.IntegralHeight = False
-        Me.lstArtist.Location = New System.Drawing.Point(152, 56)
+        Me.lstArtist.Location = New System.Drawing.Point(144, 56)
         Me.lstArtist.Name = "lstArtist"
         Me.lstArtist.ScrollAlwaysVisible = True
         Me.lstArtist.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended
