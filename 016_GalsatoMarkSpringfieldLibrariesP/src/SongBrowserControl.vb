@@ -198,6 +198,7 @@ Public Class SongBrowserControl
                 End If
             Catch Ex As Exception
                 MessageBox.Show(Ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Me.iPodError = True
             Finally
                 ' Raised in Finally so a host's progress display closes even when reading throws.
                 RaiseEvent MessageStop()
@@ -306,7 +307,7 @@ Public Class SongBrowserControl
             End If
 
             'Build the filter
-            If NoGenre = True Then retValue += "AND (genre IS NULL "
+            If NoGenre = True Then retValue += "AND (genre IS NULL OR genre = '' "
             If genreFilter.Length > 0 Then
                 If NoGenre = True Then
                     retValue += "OR "
@@ -318,7 +319,7 @@ Public Class SongBrowserControl
             End If
             If NoGenre = True Then retValue += ") "
 
-            If NoArtist = True Then retValue += "AND (artist IS NULL "
+            If NoArtist = True Then retValue += "AND (artist IS NULL OR artist = '' "
             If artistFilter.Length > 0 Then
                 If NoArtist = True Then
                     retValue += "OR "
@@ -330,7 +331,7 @@ Public Class SongBrowserControl
             End If
             If NoArtist = True Then retValue += ") "
 
-            If NoAlbum = True Then retValue += "AND (album IS NULL "
+            If NoAlbum = True Then retValue += "AND (album IS NULL OR album = '' "
             If albumFilter.Length > 0 Then
                 If NoAlbum = True Then
                     retValue += "OR "
