@@ -251,15 +251,17 @@ Public Class Utilities
 
             Counter = 0
             i = InFileName.LastIndexOf(".")
+            If i <= InFileName.LastIndexOfAny(New Char() {"\"c, "/"c}) Then
+                i = InFileName.Length
+            End If
             MyFileName = InFileName.Substring(0, i)
-            MyFileExtension = InFileName.Substring(i + 1)
+            MyFileExtension = InFileName.Substring(i)
 
             ' Appends a counter before the last dot, so "a.tar.gz" becomes "a.tar_1.gz", then
-            ' "a.tar_2.gz". A name with no dot makes Substring throw, and the name comes back
-            ' unchanged.
+            ' "a.tar_2.gz". A name with no dot gets the counter at its end.
             While System.IO.File.Exists(RetVal)
                 Counter += 1
-                RetVal = MyFileName & "_" & Counter.ToString & "." & MyFileExtension
+                RetVal = MyFileName & "_" & Counter.ToString & MyFileExtension
             End While
 
         Catch ex As Exception
