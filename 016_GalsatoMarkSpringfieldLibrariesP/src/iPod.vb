@@ -165,8 +165,9 @@ Public Class iPod
             Dim fileName As String = iPodDrive & "\iPod_Control\Device\SysInfo"
 
             If File.Exists(fileName) Then
+                Dim iPodFile As StreamReader = Nothing
                 Try
-                    Dim iPodFile As StreamReader = New StreamReader(fileName)
+                    iPodFile = New StreamReader(fileName)
                     Dim line As String
                     Dim i As Integer
                     Dim prop As String
@@ -175,9 +176,9 @@ Public Class iPod
                     ' Peek returns -1 at end of stream, so every line is read.
                     Do While iPodFile.Peek >= 0
                         line = iPodFile.ReadLine()
-                        ' Blank lines are skipped; any other line is split at its first colon into
-                        ' key and value.
-                        If line.Length > 0 Then
+                        ' Blank lines and lines without a colon are skipped; any other line is split
+                        ' at its first colon into key and value.
+                        If line.Length > 0 AndAlso line.IndexOf(":") > -1 Then
                             i = line.IndexOf(":")
                             prop = line.Substring(0, i).Trim
                             value = line.Substring(i + 1).Trim
@@ -323,6 +324,8 @@ Public Class iPod
                     Loop
                 Catch e As Exception
                     MessageBox.Show(e.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Finally
+                    If iPodFile IsNot Nothing Then iPodFile.Close()
                 End Try
             Else
                 ' With no SysInfo, an iTunesSD file is the only sign used, and it marks the player
@@ -352,7 +355,7 @@ Public Class iPod
         Try
             If iPodDriveLetter.Length > 0 Then
                 Dim DeviceInfo As String = iPodDriveLetter & "iPod_Control\iTunes\DeviceInfo"
-                Dim fs As FileStream
+                Dim fs As FileStream = Nothing
                 Dim br As BinaryReader
                 Dim byteArray() As Char
                 Dim DeviceInfoRead As Boolean = False
@@ -376,6 +379,8 @@ Public Class iPod
                         ' partial read still falls back to the label.
                         DeviceInfoRead = True
                     Catch
+                    Finally
+                        If fs IsNot Nothing Then fs.Close()
                     End Try
                 End If
                 If Not DeviceInfoRead Then
