@@ -47,7 +47,7 @@ Public Class iTunesDB
         If IO.File.Exists(iTunesPath) Then
 
           ' Open the file
-          Dim fs As New IO.FileStream(iTunesPath, IO.FileMode.Open)
+          Dim fs As New IO.FileStream(iTunesPath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
           Dim iTunesLength As Long = fs.Length
           br = New System.IO.BinaryReader(fs)
 
@@ -730,7 +730,7 @@ Public Class iTunesDB
         Dim mhipMysteryNumber As Integer = br.ReadInt32()
 
         'junk
-        junkBytes = ReadBytesBounded(mhipSize - 28)
+        junkBytes = ReadBytesBounded(mhipSize - 32)
 
         'Add the values to the DataTable
         playlistSongRow = ds.Tables("playlistsong").NewRow
