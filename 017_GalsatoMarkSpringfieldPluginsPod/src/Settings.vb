@@ -21,8 +21,9 @@ Partial Public Class Settings
     End Sub
 
     Private Sub btniTunes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btniTunes.Click
-        Dim isp As New iTunesSettings
-        isp.ShowDialog()
+        Using isp As New iTunesSettings
+            isp.ShowDialog()
+        End Using
     End Sub
 
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
