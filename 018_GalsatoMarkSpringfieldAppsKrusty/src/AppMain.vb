@@ -122,11 +122,12 @@ Public Class AppMain
          End If
       End If
 
+      GC.KeepAlive(mtx)
 	End Sub
 
    ''' <summary>
-   ''' Only the first prior folder found is migrated and then deleted. The list runs newest first,
-   ''' so the latest older data is the one kept.
+   ''' Only the first prior folder found is migrated, and it is deleted once every entry is
+   ''' carried over. The list runs newest first, so the latest older data is the one kept.
    ''' </summary>
    Private Shared Sub CheckForUpgrade()
       Try
@@ -144,6 +145,7 @@ Public Class AppMain
                Dim prevMyDocPodPlus As String = newMyDocPodPlus.Substring(0, verpos) & version
                If System.IO.Directory.Exists(prevMyDocPodPlus) Then
                   Dim entries As String() = System.IO.Directory.GetFileSystemEntries(prevMyDocPodPlus)
+                  Dim allCarried As Boolean = True
                   For Each entry As String In entries
                      Try
                         ' Entries whose path contains WinPP.sys are not carried over and go away
@@ -155,16 +157,19 @@ Public Class AppMain
                               ' Folders are moved, but files are copied without overwrite, so a
                               ' file already in the new folder keeps its content.
                               System.IO.Directory.Move(entry, newEntry)
-                           Else
+                           ElseIf Not System.IO.File.Exists(newEntry) Then
                               System.IO.File.Copy(entry, newEntry, False)
                            End If
                         End If
                      Catch ex As Exception
                         ' One failed entry does not stop the others from being handled.
                         Debug.WriteLine(ex.Message)
+                        allCarried = False
                      End Try
                   Next
-                  System.IO.Directory.Delete(prevMyDocPodPlus, True)
+                  If allCarried Then
+                     System.IO.Directory.Delete(prevMyDocPodPlus, True)
+                  End If
                   Exit For
                End If
             Next
