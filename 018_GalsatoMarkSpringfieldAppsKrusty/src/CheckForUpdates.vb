@@ -106,9 +106,12 @@ Public Class CheckForUpdates
 
 							Dim i As Integer
 							Dim cval, rval As Integer
-							For i = 0 To cur.GetLength(0) - 1
-								cval = System.Convert.ToInt32(cur(i))
-								rval = System.Convert.ToInt32(req(i))
+							Dim n As Integer = Math.Max(cur.GetLength(0), req.GetLength(0))
+							For i = 0 To n - 1
+								cval = 0
+								rval = 0
+								If i < cur.GetLength(0) Then cval = System.Convert.ToInt32(cur(i))
+								If i < req.GetLength(0) Then rval = System.Convert.ToInt32(req(i))
 								If cval > rval Then
 									canUseUpdate = True
 									' no further comparison necessary.
@@ -117,7 +120,12 @@ Public Class CheckForUpdates
 									Exit For
 								End If
 							Next
-						Catch
+							If i = n Then
+								' all parts equal
+								canUseUpdate = True
+							End If
+						Catch ex As Exception
+							Libraries.PluginLibrary.LogFile.WriteLog("Main.UpdateCheck.CheckVersions", ex.Message, True, False)
 						End Try
 					Else
 						canUseUpdate = True
