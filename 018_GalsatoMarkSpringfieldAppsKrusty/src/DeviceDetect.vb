@@ -15,6 +15,8 @@ Public Class DeviceDetect
     Public Event iPodMounted(ByVal iPodDriveLetter As String)
     Public Event DeviceDismounted(ByVal DeviceDriveLetter As String)
 
+    Private hDevNotify As IntPtr
+
     Public Sub New()
         InitializeComponent()
         ' Reading Handle inside registration creates the window handle, so registering from the
@@ -49,11 +51,13 @@ Public Class DeviceDetect
         lReturnValue = RegisterDeviceNotification(Handle, lBuffer, DEVICE_NOTIFY_WINDOW_HANDLE)
 
         Marshal.PtrToStructure(lBuffer, DevBroadcast)
+        Marshal.FreeHGlobal(lBuffer)
+        hDevNotify = lReturnValue
 
         '' See if RegisterDeviceNotification() call was failed.
         Dim lErrorValue As Integer  '' GetLastError() Return
         ' A zero notify handle means registration failed, and the raw error code is shown.
-        If (lReturnValue.ToInt32 = IntPtr.Zero.ToInt32) Then
+        If lReturnValue.Equals(IntPtr.Zero) Then
             '' Failed
             lErrorValue = GetLastError()
 
@@ -61,6 +65,14 @@ Public Class DeviceDetect
             MessageBox.Show(lErrorValue.ToString)
         End If
 
+    End Sub
+
+    Protected Overrides Sub OnHandleDestroyed(ByVal e As EventArgs)
+        If Not hDevNotify.Equals(IntPtr.Zero) Then
+            UnregisterDeviceNotification(hDevNotify)
+            hDevNotify = IntPtr.Zero
+        End If
+        MyBase.OnHandleDestroyed(e)
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
@@ -88,27 +100,28 @@ Public Class DeviceDetect
             If hdr.dbcc_devicetype = DBT_DEVTYP_VOLUME Then
                 Marshal.PtrToStructure(msg.LParam, vdi)
 
-                Dim c As Integer
-                ' Bit 0 of the unit mask is drive A, so a mask of 16 gives log2 = 4, and 4 + 65 is
+                ' Bit 0 of the unit mask is drive A, so bit 4 set gives 4, and 4 + 65 is
                 ' "E".
-                c = Convert.ToInt32(Math.Log(vdi.dbcv_unitmask, 2))
+                For c As Integer = 0 To 25
+                    If ((vdi.dbcv_unitmask >> c) And 1) = 1 Then
+                        Dim ch As Char
+                        ch = Convert.ToChar(c + 65)
 
-                Dim ch As Char
-                ch = Convert.ToChar(c + 65)
+                        Dim DeviceDriveLetter As String = ch.ToString
 
-                Dim DeviceDriveLetter As String = ch.ToString
-
-                If deviceType = DBT_DEVICEARRIVAL Then
-                    ' On arrival, a volume counts as a player only when an iPod_Control folder is
-                    ' at its root.
-                    If Directory.Exists(DeviceDriveLetter & ":\iPod_Control") Then
-                        RaiseEvent iPodMounted(DeviceDriveLetter)
+                        If deviceType = DBT_DEVICEARRIVAL Then
+                            ' On arrival, a volume counts as a player only when an iPod_Control folder is
+                            ' at its root.
+                            If Directory.Exists(DeviceDriveLetter & ":\iPod_Control") Then
+                                RaiseEvent iPodMounted(DeviceDriveLetter)
+                            End If
+                        Else
+                            ' Removal is raised for every volume, because the removed drive can no longer
+                            ' be checked for the folder.
+                            RaiseEvent DeviceDismounted(DeviceDriveLetter)
+                        End If
                     End If
-                Else
-                    ' Removal is raised for every volume, because the removed drive can no longer
-                    ' be checked for the folder.
-                    RaiseEvent DeviceDismounted(DeviceDriveLetter)
-                End If
+                Next
             End If
         End If
     End Sub

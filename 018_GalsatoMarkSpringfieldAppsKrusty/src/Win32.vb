@@ -115,6 +115,10 @@ Public Class DEV_BROADCAST_HDR
     Public Shared Function RegisterDeviceNotification(ByVal hRecipient As IntPtr, ByVal NotificationFilter As IntPtr, ByVal Flags As Integer) As IntPtr
     End Function
 
+    <DllImport("user32.dll", EntryPoint:="UnregisterDeviceNotification")> _
+    Public Shared Function UnregisterDeviceNotification(ByVal Handle As IntPtr) As Boolean
+    End Function
+
     <DllImport("kernel32.dll", EntryPoint:="GetLastError")> _
     Public Shared Function GetLastError() As Integer
     End Function

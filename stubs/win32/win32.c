@@ -5,6 +5,7 @@
  * that GetLastError then reports:
  *   RegisterDeviceNotification  a registration handle for the window (Linux sends the window no
  *                               device messages, so nothing arrives through it)
+ *   UnregisterDeviceNotification  frees that handle
  *   CreateFile                  opens a file by path; a "\\.\X:" volume name fails, since Linux
  *                               has no drive letters
  *   DeviceIoControl             refused: no volume handle exists to control or eject
@@ -63,7 +64,7 @@ int GetLastError(void)
 	return last_error;
 }
 
-/* The handle records whom the registration is for; the caller never unregisters it. */
+/* The handle records whom the registration is for, until UnregisterDeviceNotification frees it. */
 struct notification { void *recipient; int flags; };
 
 void *RegisterDeviceNotification(void *recipient, void *filter, int flags)
@@ -81,6 +82,16 @@ void *RegisterDeviceNotification(void *recipient, void *filter, int flags)
 	n->recipient = recipient;
 	n->flags = flags;
 	return n;
+}
+
+int UnregisterDeviceNotification(void *handle)
+{
+	if (handle == NULL) {
+		last_error = ERROR_INVALID_HANDLE;
+		return 0;
+	}
+	free(handle);
+	return 1;
 }
 
 /* Handles are file descriptors; INVALID_HANDLE_VALUE is -1, as on Windows. */
