@@ -20,10 +20,12 @@ Public Class DisableiTunesSync
             oSettingsDB.SetSetting(Application.ProductName, "DisplayiTunesSyncMsg", bDisplayMsg.ToString)
 
             oSettingsDB.SetSetting(Application.ProductName, "DisableiTunesiPodDetection", chkDisableDetection.Checked.ToString)
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
         End Try
 
-        ' This runs after the Try block, so the dialog closes with OK whether or not the settings
+        ' This runs after the Try block, so the dialog closes with OK only when the settings
         ' were saved.
         Me.DialogResult = Windows.Forms.DialogResult.OK
 
