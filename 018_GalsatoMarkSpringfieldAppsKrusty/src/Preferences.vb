@@ -61,17 +61,18 @@ Public Class Preferences
                 'get user settings
                 regKey = Microsoft.Win32.Registry.CurrentUser
                 If Not regKey Is Nothing Then regKey = regKey.OpenSubKey("Software", False)
-                If Not regKey Is Nothing Then regKey = regKey.OpenSubKey("Microsoft", False)
-                If Not regKey Is Nothing Then regKey = regKey.OpenSubKey("Windows NT", False)
-                If Not regKey Is Nothing Then regKey = regKey.OpenSubKey("CurrentVersion", False)
-                If Not regKey Is Nothing Then regKey = regKey.OpenSubKey("Windows Messaging Subsystem", False)
-                If Not regKey Is Nothing Then regKey = regKey.OpenSubKey("Profiles", False)
+                If Not regKey Is Nothing Then regKey = OpenChildKey(regKey, "Microsoft")
+                If Not regKey Is Nothing Then regKey = OpenChildKey(regKey, "Windows NT")
+                If Not regKey Is Nothing Then regKey = OpenChildKey(regKey, "CurrentVersion")
+                If Not regKey Is Nothing Then regKey = OpenChildKey(regKey, "Windows Messaging Subsystem")
+                If Not regKey Is Nothing Then regKey = OpenChildKey(regKey, "Profiles")
                 If Not regKey Is Nothing Then
                     ' The default profile is read before the subkey names. If DefaultProfile is
-                    ' missing, GetValue returns Nothing and ToString throws, the catch swallows
-                    ' it, and the list stays as the single blank entry.
-                    strOutlookDefaultProfile = regKey.GetValue("DefaultProfile").ToString
+                    ' missing, GetValue returns the empty default, so the subkey names are still
+                    ' read.
+                    strOutlookDefaultProfile = regKey.GetValue("DefaultProfile", "").ToString
                     strOLProfileList = regKey.GetSubKeyNames
+                    regKey.Close()
                 End If
             Catch 'Ignore this error
             End Try
@@ -410,4 +411,12 @@ Public Class Preferences
     Private Sub SetProfileAccess()
         cboOutlookProfile.Enabled = radProfileUse.Checked
     End Sub
+
+    Private Function OpenChildKey(ByVal Parent As Microsoft.Win32.RegistryKey, ByVal Name As String) As Microsoft.Win32.RegistryKey
+        Try
+            Return Parent.OpenSubKey(Name, False)
+        Finally
+            Parent.Close()
+        End Try
+    End Function
 End Class
