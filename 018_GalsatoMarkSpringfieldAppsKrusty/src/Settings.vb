@@ -7,6 +7,7 @@ Public Class Settings
         Dim lvwi As New ListViewItem(Plugin.Caption)
         Dim ico As New Icon(Plugin.PluginIcon, Me.imlPlugins.ImageSize)
         Me.imlPlugins.Images.Add(ico)
+        ico.Dispose()
         ' The icon was just appended, so it is the last image.
         lvwi.ImageIndex = Me.imlPlugins.Images.Count - 1
         lvwi.Tag = Plugin
@@ -24,7 +25,11 @@ Public Class Settings
             Dim plugin As BasePlugin = CType(lvwPlugins.SelectedItems(0).Tag, BasePlugin)
 
             Me.lblPluginInfo.Text = plugin.Caption & " Settings"
-            Me.lblPluginInfo.Image = (New Icon(plugin.PluginIcon, Me.lblPluginInfo.Height, Me.lblPluginInfo.Height)).ToBitmap()
+            Dim oldImage As Image = Me.lblPluginInfo.Image
+            Using ico As New Icon(plugin.PluginIcon, Me.lblPluginInfo.Height, Me.lblPluginInfo.Height)
+                Me.lblPluginInfo.Image = ico.ToBitmap()
+            End Using
+            If oldImage IsNot Nothing Then oldImage.Dispose()
             Dim settingsControl As PluginSettingsControl = plugin.GetSettingsControl()
             If Not settingsControl Is Nothing Then
                 settingsControl.Parent = Me.pnlSettings
@@ -34,7 +39,7 @@ Public Class Settings
                 settingsControl.Show()
                 Me.pnlSettings.Visible = True
             Else
-                Me.pnlSettings.Controls.Clear()
+                Me.pnlSettings.Visible = False
             End If
         End If
     End Sub
