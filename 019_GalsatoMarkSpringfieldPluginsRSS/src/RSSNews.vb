@@ -24,6 +24,11 @@ Public Class RSSNews
     ''' item is still present in a feed downloaded this session.
     ''' </summary>
     Private dsHistory As DataSet
+
+    ''' <summary>
+    ''' Set by GetRSSFeed when the last download or parse of a feed ended with an error.
+    ''' </summary>
+    Private blnFeedFailed As Boolean
 #End Region
 
 #Region "Constructors"
@@ -74,7 +79,8 @@ Public Class RSSNews
             UpgradeDataHistory()
 
             ' Every history row starts the session unmarked. GetRSSFeed and Synchronize set found
-            ' back to True, and Synchronize deletes the rows still False before saving.
+            ' back to True, and Synchronize deletes the rows still False, except for feeds it did
+            ' not fully read, before saving.
             For Each drHistory In dsHistory.Tables(0).Rows
                 drHistory("found") = False
             Next
@@ -194,6 +200,7 @@ Public Class RSSNews
         ' Values are not reset between items, so an item that omits an element carries the
         ' previous value. On error a message is shown and the rows gathered so far are returned.
         Dim dt As DataTable
+        blnFeedFailed = False
 
         Try
             dt = New DataTable
@@ -294,7 +301,7 @@ Public Class RSSNews
                             If dtePubDate = DateTime.MinValue Then
                                 lstDataRow = dsHistory.Tables(0).Select("feedid = " & FeedId.ToString & " AND title = '" & Title.Replace("'", "''") & "'")
                             Else
-                                lstDataRow = dsHistory.Tables(0).Select("feedid = " & FeedId.ToString & " AND pubdate = #" & dtePubDate.ToString("F") & "# AND title = '" & Title.Replace("'", "''") & "'")
+                                lstDataRow = dsHistory.Tables(0).Select("feedid = " & FeedId.ToString & " AND pubdate = #" & dtePubDate.ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "# AND title = '" & Title.Replace("'", "''") & "'")
                             End If
                             If lstDataRow.Length = 0 Then
                                 Dim dr As DataRow = dt.NewRow()
@@ -329,14 +336,17 @@ Public Class RSSNews
             Catch e As WebException
                 ' Unreachable URLs get the localized message; other errors show their own text.
                 ' Both show a dialog, including during sync.
+                blnFeedFailed = True
                 MessageBox.Show(String.Format(textRes.GetString("ERR_WEB_URL"), rssURL), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Catch e As Exception
+                blnFeedFailed = True
                 MessageBox.Show(e.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Finally
                 ' Close the reader
                 objReader.Close()
             End Try
         Catch ex As Exception
+            blnFeedFailed = True
             Debug.WriteLine(ex.Message)
         End Try
 
@@ -434,6 +444,7 @@ Public Class RSSNews
             Save()
             RefreshData()
         End If
+        objEdit.Dispose()
 
     End Sub
 
@@ -453,6 +464,7 @@ Public Class RSSNews
             If drFeed.Length > 0 Then
                 If MessageBox.Show(String.Format(textRes.GetString("MSG_CONFIRM_REMOVE"), drFeed(0).Item("description")), Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                     drFeed(0).Delete()
+                    ds.Tables(0).AcceptChanges()
                     Save()
                     RefreshData()
                 End If
@@ -554,6 +566,7 @@ Public Class RSSNews
         Dim objSettings As New SettingsDB
         Dim i As Integer = 0
         Dim cnt As Integer = 0
+        Dim lstKeep As New System.Collections.Generic.List(Of Integer)
 
         ' Get a count of the number of feeds we will be syncing...used to display to the user how much we've actually done...
         For Each drFeed As DataRow In ds.Tables(0).Rows
@@ -582,10 +595,12 @@ Public Class RSSNews
                         Dim strURL As String = drFeed("url").ToString
                         Dim feedId As Integer = Convert.ToInt32(drFeed("id"))
                         Dim dt As DataTable = GetRSSFeed(strURL, feedId)
+                        If blnFeedFailed Then lstKeep.Add(feedId)
 
                         ' Parse through the RSS feed
                         For Each drRSS As DataRow In dt.Rows
                             If ProgressCancelled Then
+                                lstKeep.Add(feedId)
                                 Exit For
                             End If
 
@@ -629,7 +644,11 @@ Public Class RSSNews
                             drHistory("found") = True
                             dsHistory.Tables(0).Rows.Add(drHistory)
                         Next
+                    Else
+                        lstKeep.Add(Convert.ToInt32(drFeed("id")))
                     End If
+                Else
+                    lstKeep.Add(Convert.ToInt32(drFeed("id")))
                 End If
             Next
 
@@ -638,10 +657,11 @@ Public Class RSSNews
             ' Runs backwards so that rows removed from the collection by Delete do not shift the
             ' indexes still to visit.
             For j = dsHistory.Tables(0).Rows.Count - 1 To 0 Step -1
-                If Not dsHistory.Tables(0).Rows(j)("found") Then
+                If Not dsHistory.Tables(0).Rows(j)("found") AndAlso Not lstKeep.Contains(Convert.ToInt32(dsHistory.Tables(0).Rows(j)("feedid"))) Then
                     dsHistory.Tables(0).Rows(j).Delete()
                 End If
             Next
+            dsHistory.Tables(0).AcceptChanges()
             SaveHistory()
 
             DisplayPreview()

@@ -55,6 +55,20 @@ Public Class RSSNewsTests
   End Sub
 
   <Fact>
+  Public Sub PreviewListsTheItemsUnderACultureWithOtherDateNames()
+    Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+    Try
+      Feed(AddressOf plugin.AddButtonClicked, "Gadgets", "http://tech.example.org/feeds/latest.rss", False)
+      ui.Run(Sub() Feeds().Items(0).Selected = True)
+      Assert.Equal(3, Ui.Find(Of ListView)(plugin, "lvwNews").Items.Count)
+      Assert.Empty(ui.Boxes)
+    Finally
+      Threading.Thread.CurrentThread.CurrentCulture = culture
+    End Try
+  End Sub
+
+  <Fact>
   Public Sub SyncWritesNewItemsWithFullStoryAndDropsOldNews()
     Dim old As String = Path.Combine(ui.Player, "Notes", "RSS News", "Yesterday", "Old story.txt")
     Directory.CreateDirectory(Path.GetDirectoryName(old))
@@ -77,6 +91,16 @@ Public Class RSSNewsTests
     ' Items already sent are not sent again.
     Directory.Delete(Path.Combine(ui.Player, "Notes", "RSS News"), True)
     ui.Run(AddressOf plugin.Synchronize)
+    Assert.Empty(ui.Notes("RSS News"))
+
+    ' At the next start, a sync with the feed unticked keeps its history, so ticking it again
+    ' sends nothing.
+    Dim nextStart As RSSNews = ui.Host(New RSSNews)
+    Dim feedsNow As ListView = Ui.Find(Of ListView)(nextStart, "lvwFeeds")
+    feedsNow.Items(0).Checked = False
+    ui.Run(AddressOf nextStart.Synchronize)
+    feedsNow.Items(0).Checked = True
+    ui.Run(AddressOf nextStart.Synchronize)
     Assert.Empty(ui.Notes("RSS News"))
   End Sub
 
