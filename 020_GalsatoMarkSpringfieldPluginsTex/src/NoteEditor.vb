@@ -70,12 +70,14 @@ Partial Public Class NoteEditor
                         Dim oldNoteFolder As String = "Library\" & Me.originalCategory
                         'Delete the original note
                         success = Note.DeleteNoteFromiPod(iPodDrive, oldNoteFolder, originalNoteFileName, originalAsContact)
+                        ' Once the original is gone, a later save only writes the new copy.
+                        If success Then editMode = False
                     End If
                     If success Then
                         Note.TransferNoteToiPod(iPodDrive, txtName.Text.Trim, txtNote.Text.Trim, noteFolder)
+                        DialogResult = DialogResult.OK
+                        Close()
                     End If
-                    DialogResult = DialogResult.OK
-                    Close()
                 Catch ex As Exception
                     ' On an error the form stays open, since Close is not reached, and the
                     ' message goes to the log.
