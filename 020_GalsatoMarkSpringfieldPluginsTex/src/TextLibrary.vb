@@ -170,6 +170,7 @@ Public Class TextLibrary
         Dim oAdd As New NoteEditor(Me.iPodDrive)
 
         oAdd.ShowDialog()
+        oAdd.Dispose()
         Me.RefreshCategories()
     End Sub
 
