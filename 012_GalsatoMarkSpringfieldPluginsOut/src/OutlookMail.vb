@@ -48,9 +48,10 @@ System.Reflection.Assembly.GetExecutingAssembly())
         dtMail.Columns.Add("subject", GetType(String))
         dtMail.Columns.Add("receiveddate", GetType(Date))
 
+        Dim oState As IntPtr
         Try
             If Not Preview OrElse ShowPreview Then
-                Dim oState As IntPtr = ClickYesStart()
+                oState = ClickYesStart()
                 Dim oSettings As New SettingsDB
                 Dim bMailFailMessage As Boolean = Boolean.Parse(oSettings.GetSetting("Outlook Mail", "MailFailMessage", "true"))
                 Dim iMailDays As Integer = Convert.ToInt32(oSettings.GetSetting("Outlook Mail", "MailDays", "0"))
@@ -105,10 +106,11 @@ System.Reflection.Assembly.GetExecutingAssembly())
                     dv.AllowNew = False
                     Me.xdgMail.DataSource = dv
                 End If
-                ClickYesStop(oState)
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Finally
+            ClickYesStop(oState)
         End Try
         Return intCount
     End Function
