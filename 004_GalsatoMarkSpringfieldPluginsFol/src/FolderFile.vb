@@ -512,6 +512,7 @@ Public Class FolderFile
             If lrdr.Length > 0 Then
                 If MessageBox.Show(String.Format(textRes.GetString("MSG_VERIFY_REMOVE"), lrdr(0)("description").ToString), Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                     lrdr(0).Delete()
+                    ds.Tables(0).AcceptChanges()
                     Me.Save()
                     RefreshData()
                 End If
