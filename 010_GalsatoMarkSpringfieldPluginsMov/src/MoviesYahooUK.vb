@@ -192,6 +192,7 @@ Public Class MoviesYahooUK
                 If MessageBox.Show(String.Format(textRes.GetString("MSG_CONFIRM_REMOVE"), (drArr(0).Item("name").ToString)), Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 
                     drArr(0).Delete()
+                    ds.Tables.Item(0).AcceptChanges()
 
                     Save()
 
