@@ -257,6 +257,7 @@ Public Class WeatherChannel
 
         If MessageBox.Show(String.Format(textRes.GetString("MSG_VERIFY_REMOVE"), dr(0).Item("description").ToString()), Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
           dr(0).Delete()
+          ds.Tables(0).AcceptChanges()
           Save()
           RefreshData()
         End If
