@@ -30,7 +30,8 @@ Public Class WeatherTests
     Location(AddressOf plugin.AddButtonClicked, "62701", 3, "imperial")
     Dim days As ListView = Preview()
     Assert.Equal(3, days.Items.Count)
-    Assert.Equal(Date.Today.AddDays(1).ToString("dddd"), days.Items(1).Text)
+    ' The forecast starts from the date at the location (Springfield, IL: UTC-6 in the stand-in's data).
+    Assert.Equal(Date.UtcNow.AddHours(-6).Date.AddDays(1).ToString("dddd"), days.Items(1).Text)
     Assert.EndsWith(Chr(176) & "F", days.Items(1).SubItems(1).Text)
 
     ui.Run(AddressOf plugin.Synchronize)
