@@ -115,6 +115,7 @@ Partial Public Class DirectionsYahooUS
 			Save()
 			RefreshData()
 		End If
+		dlg.Dispose()
 	End Sub
 
 	Private Sub RefreshData()
@@ -329,6 +330,7 @@ Partial Public Class DirectionsYahooUS
 						Save()
 						RefreshData()
 					End If
+					dlg.Dispose()
 				End If
 			End If
 		Catch ex As Exception

@@ -556,6 +556,7 @@ Public Class FolderFile
                 End If
             End If
         End If
+        a.Dispose()
 
     End Sub
 #End Region

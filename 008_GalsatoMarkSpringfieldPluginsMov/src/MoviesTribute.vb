@@ -159,7 +159,9 @@ Partial Public Class MoviesTribute
           RefreshData()
         Next dr
       End If
+      b.Dispose()
     End If
+    d.Dispose()
   End Sub
 
   ' Parameters:

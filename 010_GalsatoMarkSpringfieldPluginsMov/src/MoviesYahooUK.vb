@@ -177,7 +177,9 @@ Public Class MoviesYahooUK
                     RefreshData()
                 Next
             End If
+            dlgTheater.Dispose()
         End If
+        dlgSearch.Dispose()
     End Sub
 
     Public Overrides Sub RemoveButtonClicked()

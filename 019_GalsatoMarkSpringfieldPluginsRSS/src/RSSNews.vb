@@ -887,6 +887,7 @@ Public Class RSSNews
                 RefreshData()
 
             End If
+            SuggestedFeeds.Dispose()
 
         Catch ex As Exception
             LogFile.WriteLog("RSSNewsPlugin.RSSNews.CustomButton1Clicked", ex.Message, True, True)

@@ -238,6 +238,7 @@ Public Class WeatherChannel
       RefreshData()
 
     End If
+    edit.Dispose()
 
   End Sub
 
