@@ -130,13 +130,15 @@ Public Class Note
         End If
         Dim writer As New IO.StreamWriter(FileName, False, System.Text.Encoding.UTF8)
 
-        ' Readers skip a first line that starts with "<?xml encoding" and take the next line as
-        ' the title.
-        writer.WriteLine("<?xml encoding=""UTF8""?>")
-        writer.WriteLine("<TITLE>" & Title.Trim & "</TITLE>")
-        writer.Write(Body)
-
-        writer.Close()
+        Try
+          ' Readers skip a first line that starts with "<?xml encoding" and take the next line as
+          ' the title.
+          writer.WriteLine("<?xml encoding=""UTF8""?>")
+          writer.WriteLine("<TITLE>" & Title.Trim & "</TITLE>")
+          writer.Write(Body)
+        Finally
+          writer.Close()
+        End Try
 
         'Assign the filepath() to the TransferNoteToiPod return parameter...
         TransferNoteToiPod = FileName
@@ -264,6 +266,7 @@ Public Class Note
   'Saves a note as a contact
   Private Shared Function SaveNoteAsContact(ByVal iPodDriveLetter As String, ByVal Title As String, ByVal Body As String, ByVal NoteDir As String, ByVal NamePrefix As String, ByVal FilePrefix As String) As String
     SaveNoteAsContact = ""
+    Dim writer As IO.StreamWriter = Nothing
     Try
 
       Dim FilePath As String
@@ -276,7 +279,7 @@ Public Class Note
       If IO.Directory.Exists(FilePath) = False Then
         IO.Directory.CreateDirectory(FilePath)
       End If
-      Dim writer As New IO.StreamWriter(FileName, False, System.Text.Encoding.UTF8)
+      writer = New IO.StreamWriter(FileName, False, System.Text.Encoding.UTF8)
 
       writer.WriteLine("BEGIN:VCARD")
       ' GetNoteList and GetEntireNoteText skip the first line and require this exact second line.
@@ -306,12 +309,13 @@ Public Class Note
       TextReader.Close()
 
       writer.WriteLine("END:VCARD")
-      writer.Close()
 
 
     Catch ex As Exception
       SaveNoteAsContact = ""
       MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+    Finally
+      If writer IsNot Nothing Then writer.Close()
     End Try
 
   End Function
