@@ -40,6 +40,8 @@ Public Class iTunesInfoUpdate
     End Sub
 
     Public Overrides Sub iPodChanged()
+        sbcBrowser.iPodDrive = iPodDrive
+        sbcBrowser.iPodMounted = iPodMounted
         ' The browser is refreshed only once this control sits on a form. Before that, the Load
         ' handler does the first refresh.
         If Me.FindForm Is Nothing = False Then
