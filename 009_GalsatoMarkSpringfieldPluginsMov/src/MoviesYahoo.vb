@@ -349,13 +349,12 @@ Public Class MoviesYahoo
 
                                                 If intPosNext = -1 OrElse intPosNext > intRatingNext Then
                                                     intPosNext = strResult.IndexOf("<br>", intPos)
-                                                    strRating = If(blnNotRated, "Not Rated", strResult.Substring(intPos + 5, intPosNext - intPos - 5).Replace(Chr(13), "").Replace(Chr(10), "").Trim)
-                                                Else
-                                                    ' The rating is the text between "Rated" (5
-                                                    ' characters) and the comma. For example, "Rated
-                                                    ' PG-13, 1 hr 30 min" gives "PG-13"; "Not Rated, ..." stays "Not Rated".
-                                                    strRating = If(blnNotRated, "Not Rated", strResult.Substring(intPos + 5, intPosNext - intPos - 5).Replace(Chr(13), "").Replace(Chr(10), "").Trim)
                                                 End If
+                                                ' The rating is the text between "Rated" (5
+                                                ' characters) and the comma, or the line break when
+                                                ' no comma follows. For example, "Rated
+                                                ' PG-13, 1 hr 30 min" gives "PG-13"; "Not Rated, ..." stays "Not Rated".
+                                                strRating = If(blnNotRated, "Not Rated", strResult.Substring(intPos + 5, intPosNext - intPos - 5).Replace(Chr(13), "").Replace(Chr(10), "").Trim)
 
                                                 intTemp = strResult.IndexOf("<br>", intPosNext)
 
