@@ -195,10 +195,6 @@ Public Class Internet
           End If
         End While
 
-        'Close both input and output streams
-        RemoteStream.Close()
-        LocalStream.Close()
-
         'Success!
         If _ProgressCancelled = False Then
           ReturnValue = "OK"
