@@ -588,13 +588,14 @@ Public Class Parameters
                     ' updates curAlbum; swapping them would stop the artist from repeating.
                     If artist <> curArtist OrElse (includeAlbum AndAlso album <> curAlbum) Then
                         curArtist = artist
+                        curAlbum = Nothing
                         sw.WriteLine("    <tr>")
                         sw.WriteLine("        <td class=artist colspan=8>" & FormatForHTML(artist) & "</td>")
                         sw.WriteLine("    </tr>")
                     End If
                 End If
                 If includeAlbum Then
-                    ' The mirror test on artist ensures that a new artist always gets its album
+                    ' The artist block above clears curAlbum, so a new artist always gets its album
                     ' header, even when two artists share an album name.
                     If album <> curAlbum OrElse (includeArtist AndAlso artist <> curArtist) Then
                         curAlbum = album
@@ -1068,6 +1069,7 @@ Public Class Parameters
                     ' test must run before the album block updates curAlbum.
                     If artist <> curArtist OrElse (includeAlbum AndAlso album <> curAlbum) Then
                         curArtist = artist
+                        curAlbum = Nothing
                         sw.WriteLine()
                         sw.WriteLine(artist)
                     End If

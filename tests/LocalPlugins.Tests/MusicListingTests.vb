@@ -108,6 +108,20 @@ Public Class MusicListingTests
   End Sub
 
   <Fact>
+  Public Sub ListingsWithoutGenreGiveEachArtistTheirAlbum()
+    ' Harbour Lights and then Mira Okafor each have an album named Salt.
+    Pick(Find(Of ComboBox)(plugin, "cboPlaylist"), "Favourites")
+    Find(Of Button)(plugin, "btnSelectAll").PerformClick()
+    Dim done As Action(Of Form) = Reply(DialogResult.OK)
+    Answer(Export("radFormatHTMLStatic", "list.html", "Artist", "Album", "Title"), done,
+           Export("radFormatText", "list.txt", "Artist", "Album", "Title"), done, Click("btnCancel"))
+    plugin.CustomButton1Clicked()
+    Assert.True(AllAnswered)
+    Assert.Equal(2, Text.RegularExpressions.Regex.Matches(File.ReadAllText(Path.Combine(out, "list.html")), "<td class=album colspan=8>Salt</td>").Count)
+    Assert.Equal(2, File.ReadAllLines(Path.Combine(out, "list.txt")).Count(Function(l) l = "Salt"))
+  End Sub
+
+  <Fact>
   Public Sub StyleEditorPreviewWritesTheStyledListing()
     Environment.CurrentDirectory = out
     Find(Of Button)(plugin, "btnSelectAll").PerformClick()

@@ -18,7 +18,7 @@ Public Class Player
     Directory.CreateDirectory(Application.UserAppDataPath)
     Songs.Add(New Song With {.Title = "Morning Tide", .Artist = "Harbour Lights", .Album = "Salt", .Genre = "Folk", .Year = 2004, .Track = 1, .Bitrate = 192, .Size = 4000000, .Rating = 80, .PlayCount = 12, .LastPlayed = New Date(2006, 3, 14, 8, 15, 0)})
     Songs.Add(New Song With {.Title = "Grid Lines", .Artist = "Copper Static", .Album = "Signal", .Genre = "Electronic", .Year = 2005, .Track = 2, .Bitrate = 256, .Size = 6000000, .Rating = 40, .PlayCount = 3})
-    Songs.Add(New Song With {.Title = "Paper Boats", .Artist = "Mira Okafor", .Album = "Small Hours", .Genre = "Jazz", .Year = 2003, .Track = 4, .Bitrate = 160, .Size = 3000000})
+    Songs.Add(New Song With {.Title = "Paper Boats", .Artist = "Mira Okafor", .Album = "Salt", .Genre = "Jazz", .Year = 2003, .Track = 4, .Bitrate = 160, .Size = 3000000})
     Dim lists As New List(Of Playlist) From {New Playlist("Favourites", {Songs(2), Songs(0)})}
     Drive = PlayerMaker.Make(Root, name, Songs, lists)
   End Sub
