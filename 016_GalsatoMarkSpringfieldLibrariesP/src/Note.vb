@@ -208,8 +208,11 @@ Public Class Note
             NoteSegmentCharacterCount = CInt(3800 / NoteSegmentByteCount - ThisPageTitle.Length)
 
             ' A segment is 3800 divided by the one-byte size of "A", minus the page title length.
-            ' "Page 1" gives 3794 characters and "Page 10" gives 3793. The limit is applied to
-            ' characters, not bytes.
+            ' "Page 1" gives 3794 characters and "Page 10" gives 3793. Text with multi-byte
+            ' characters is then cut back until the segment's UTF-8 bytes fit that same count.
+            Do While System.Text.Encoding.UTF8.GetByteCount(NoteBodyChars, characterCounter, Math.Min(NoteSegmentCharacterCount, Body.Length - characterCounter)) > 3800 - ThisPageTitle.Length
+              NoteSegmentCharacterCount = NoteSegmentCharacterCount - 1
+            Loop
             If characterCounter + NoteSegmentCharacterCount < Body.Length Then
               writer.Write(NoteBodyChars, characterCounter, NoteSegmentCharacterCount)
             Else

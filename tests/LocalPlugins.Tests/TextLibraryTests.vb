@@ -56,6 +56,13 @@ Public Class TextLibraryTests
     Answer(Fill(Sub(f) shown = Find(Of TextBox)(f, "txtNote").Text, "btnClose"))
     plugin.EditButtonClicked()
     Assert.Equal(File.ReadAllText(source), shown)
+
+    ' Greek letters take two bytes each: the pages are shorter, each within the player's 4 KB.
+    File.WriteAllText(source, String.Join(Environment.NewLine, Enumerable.Repeat("Μια γραμμή της μεγάλης ιστορίας.", 200)), Text.Encoding.UTF8)
+    Answer(Fill(Sub(f) Find(Of ComboBox)(f, "cboCategory").Text = "Greek", "btnBrowse"), ChooseFiles(source), Click("btnSave"))
+    plugin.AddButtonClicked()
+    Assert.All(Directory.GetFiles(player.Drive & "Notes/Library/Greek/Long Story"), Sub(page) Assert.InRange(New FileInfo(page).Length, 1, 4096))
+    Assert.Equal(File.ReadAllText(source), Note.GetEntireNoteText(player.Drive, "Library\Greek", "Long Story", False))
   End Sub
 
   <Fact>
