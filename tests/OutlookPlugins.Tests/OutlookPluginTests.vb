@@ -36,6 +36,8 @@ Public Class OutlookPluginTests
       "<task subject=""Done thing"" status=""olTaskComplete"" /></folder>" &
       "<folder name=""Notes"" type=""olNoteItem"">" &
       $"<note subject=""Shopping list"" modified=""{day:s}"">eggs</note></folder>" &
+      "<folder name=""Ideas"" type=""olNoteItem"">" &
+      $"<note subject=""Garden"" modified=""{day:s}"">plant beans</note></folder>" &
       "</store></outlook>")
   End Sub
 
@@ -194,6 +196,20 @@ Public Class OutlookPluginTests
     plugin.Synchronize()
     Assert.Contains("<TITLE>Shopping list</TITLE>" & Environment.NewLine & "eggs", ReadAll("Notes/Notes"))
     Assert.Equal(0, Grid(Open(New OutlookNotePlugin.OutlookNote)).Count)
+    ' A ticked folder that can no longer be opened leaves the notes it gave on the player.
+    plugin = Open(New OutlookNotePlugin.OutlookNote)
+    Check(plugin, "Ideas")
+    Call New SettingsDB().SetSetting("Outlook Notes", "NotesFailMessage", "false")
+    Dim profile As String = Path.Combine(Outlook.NameSpace.ProfileFolder, "Outlook.xml")
+    Dim saved As String = File.ReadAllText(profile)
+    File.WriteAllText(profile, saved.Replace("<folder name=""Notes""", "<folder id=""moved"" name=""Notes"""))
+    Try
+      plugin.Synchronize()
+    Finally
+      File.WriteAllText(profile, saved)
+    End Try
+    Assert.Contains("eggs", ReadAll("Notes/Notes"))
+    Assert.Contains("plant beans", ReadAll("Notes/Notes"))
     plugin.RemoveDataFromiPod()
     Assert.False(Directory.Exists(Drive & "Notes/Notes"))
   End Sub
