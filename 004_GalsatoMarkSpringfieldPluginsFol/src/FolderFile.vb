@@ -752,8 +752,8 @@ Public Class FolderFile
             End If
 
             ' The setting is stored as text. The default "false" leaves files that are no
-            ' longer listed on the player.
-            If Boolean.Parse(sdb.GetSetting("FolderFile", "RemoveMissingFiles", "false")) Then
+            ' longer listed on the player, and so does a cancelled sync.
+            If Not ProgressCancelled AndAlso Boolean.Parse(sdb.GetSetting("FolderFile", "RemoveMissingFiles", "false")) Then
                 'only clean the directory if the user wants to
                 CleanDirectory(iPodDrive & Application.ProductName & " Files", fcds)
             End If

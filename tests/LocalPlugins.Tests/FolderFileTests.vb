@@ -114,6 +114,12 @@ Public Class FolderFileTests
     Find(Of CheckBox)(settings, "chkRemoveMissing").Checked = True
     settings.Save()
 
+    ' A cancelled sync leaves the player's files as they are.
+    plugin.ProgressCancelled = True
+    plugin.Synchronize()
+    Assert.True(File.Exists(Path.Combine(copied, "sub", "b.txt")))
+    plugin.ProgressCancelled = False
+
     File.Delete(Path.Combine(docs, "sub", "b.txt"))
     plugin.Synchronize()
     Assert.True(File.Exists(Path.Combine(copied, "a.txt")))
