@@ -1265,15 +1265,16 @@ nextitem:
 			Dim strFilename As String = FindiTunes()
 			If strFilename.Length > 0 Then
 				Dim iTunesApp As Process = Process.Start(strFilename)
-				' Waits up to 60 seconds for input idle, then polls until a window of class
-				' "iTunes" exists, pumping messages meanwhile.
+				' Waits up to 60 seconds for input idle, then polls for up to 60 seconds more until a
+				' window of class "iTunes" exists, pumping messages meanwhile.
 				iTunesApp.WaitForInputIdle(60000)
 				Dim i As Integer = 0
+				Dim giveUp As Date = Date.Now.AddSeconds(60)
 				Do
 					i = Win32.FindWindow("iTunes", Nothing)
 					Application.DoEvents()
-				Loop While i = 0
-				bolReturnValue = True
+				Loop While i = 0 AndAlso Date.Now < giveUp
+				bolReturnValue = i <> 0
 			End If
 		Catch
 			bolReturnValue = False

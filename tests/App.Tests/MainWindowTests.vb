@@ -410,6 +410,20 @@ Public Class MainWindowTests
     Using main As MainForm = OpenMain()
     End Using
     Assert.Contains(Product & " could not disable the iPod detection of iTunes.", dialogs)
+
+    ' iTunes is found and started, but no window of its class ever opens: the start gives up.
+    Dim program As String = Path.Combine(Path.GetTempPath(), "iTunes-" & Guid.NewGuid.ToString("N") & ".sh")
+    File.WriteAllText(program, "#!/bin/sh" & vbLf)
+    Process.Start("chmod", "+x " & program).WaitForExit()
+    Dim command As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.CreateSubKey("applications\iTunes.exe\shell\open\command")
+    command.SetValue("", """" & program & """ ""%1""")
+    Try
+      Using main As MainForm = OpenMain()
+      End Using
+    Finally
+      Microsoft.Win32.Registry.ClassesRoot.DeleteSubKeyTree("applications\iTunes.exe")
+    End Try
+    Assert.Equal(2, dialogs.FindAll(Function(t) t = Product & " could not disable the iPod detection of iTunes.").Count)
   End Sub
 
 End Class
