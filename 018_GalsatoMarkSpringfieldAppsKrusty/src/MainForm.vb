@@ -1089,6 +1089,7 @@ nextitem:
 
 		Dim savedState As String = mySettingsDB.GetSetting(Application.ProductName, "position state", "Normal")
 		If savedState = "Maximized" Then
+			restoreClientSize = Me.ClientSize
 			Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
 		End If
 	End Sub
